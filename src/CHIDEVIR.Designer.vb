@@ -1,0 +1,203 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CHIDEVIR
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Label16 = New System.Windows.Forms.Label
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip
+        Me.ToolStripLabel1 = New System.Windows.Forms.ToolStripLabel
+        Me.StatusStrip1 = New System.Windows.Forms.StatusStrip
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Button1 = New System.Windows.Forms.Button
+        Me.Combo3 = New System.Windows.Forms.ComboBox
+        Me.Combo2 = New System.Windows.Forms.ComboBox
+        Me.Combo1 = New System.Windows.Forms.ComboBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.MaskEdBox1 = New WindowsApplication1.OzelDateTimePicker
+        Me.CheckBox1 = New System.Windows.Forms.CheckBox
+        Me.ToolStrip1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label16
+        '
+        Me.Label16.AutoSize = True
+        Me.Label16.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(162, Byte))
+        Me.Label16.ForeColor = System.Drawing.Color.FromArgb(CType(CType(153, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.Label16.Location = New System.Drawing.Point(16, 38)
+        Me.Label16.Name = "Label16"
+        Me.Label16.Size = New System.Drawing.Size(86, 13)
+        Me.Label16.TabIndex = 50
+        Me.Label16.Text = "Kaynak Şirket"
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripLabel1})
+        Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.System
+        Me.ToolStrip1.Size = New System.Drawing.Size(381, 25)
+        Me.ToolStrip1.TabIndex = 52
+        Me.ToolStrip1.Text = "ToolStrip1"
+        '
+        'ToolStripLabel1
+        '
+        Me.ToolStripLabel1.Name = "ToolStripLabel1"
+        Me.ToolStripLabel1.Size = New System.Drawing.Size(316, 22)
+        Me.ToolStripLabel1.Text = "                                                                                                       "
+        '
+        'StatusStrip1
+        '
+        Me.StatusStrip1.Location = New System.Drawing.Point(0, 210)
+        Me.StatusStrip1.Name = "StatusStrip1"
+        Me.StatusStrip1.Size = New System.Drawing.Size(381, 22)
+        Me.StatusStrip1.TabIndex = 53
+        Me.StatusStrip1.Text = "StatusStrip1"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(162, Byte))
+        Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(153, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.Label1.Location = New System.Drawing.Point(16, 65)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(68, 13)
+        Me.Label1.TabIndex = 56
+        Me.Label1.Text = "İlgili Şirket"
+        '
+        'Button1
+        '
+        Me.Button1.Location = New System.Drawing.Point(275, 174)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(75, 23)
+        Me.Button1.TabIndex = 4
+        Me.Button1.Text = "Kaydet"
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'Combo3
+        '
+        Me.Combo3.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Combo3.FormattingEnabled = True
+        Me.Combo3.Location = New System.Drawing.Point(154, 35)
+        Me.Combo3.Name = "Combo3"
+        Me.Combo3.Size = New System.Drawing.Size(196, 21)
+        Me.Combo3.TabIndex = 0
+        '
+        'Combo2
+        '
+        Me.Combo2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Combo2.FormattingEnabled = True
+        Me.Combo2.Location = New System.Drawing.Point(154, 62)
+        Me.Combo2.Name = "Combo2"
+        Me.Combo2.Size = New System.Drawing.Size(196, 21)
+        Me.Combo2.TabIndex = 1
+        '
+        'Combo1
+        '
+        Me.Combo1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Combo1.FormattingEnabled = True
+        Me.Combo1.Items.AddRange(New Object() {"Tümü", "Peşin", "Vadeli", "Kredi Kartı", "Bağlantı", "Senet", "Prim"})
+        Me.Combo1.Location = New System.Drawing.Point(154, 89)
+        Me.Combo1.Name = "Combo1"
+        Me.Combo1.Size = New System.Drawing.Size(196, 21)
+        Me.Combo1.TabIndex = 2
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(162, Byte))
+        Me.Label2.ForeColor = System.Drawing.Color.Black
+        Me.Label2.Location = New System.Drawing.Point(16, 92)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(77, 13)
+        Me.Label2.TabIndex = 59
+        Me.Label2.Text = "Ödeme Şekli"
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(162, Byte))
+        Me.Label3.ForeColor = System.Drawing.Color.FromArgb(CType(CType(153, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.Label3.Location = New System.Drawing.Point(16, 120)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(72, 13)
+        Me.Label3.TabIndex = 60
+        Me.Label3.Text = "Devir Tarihi"
+        '
+        'MaskEdBox1
+        '
+        Me.MaskEdBox1.Location = New System.Drawing.Point(154, 116)
+        Me.MaskEdBox1.Name = "MaskEdBox1"
+        Me.MaskEdBox1.Size = New System.Drawing.Size(196, 20)
+        Me.MaskEdBox1.TabIndex = 3
+        '
+        'CheckBox1
+        '
+        Me.CheckBox1.AutoSize = True
+        Me.CheckBox1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(162, Byte))
+        Me.CheckBox1.Location = New System.Drawing.Point(19, 149)
+        Me.CheckBox1.Name = "CheckBox1"
+        Me.CheckBox1.Size = New System.Drawing.Size(182, 17)
+        Me.CheckBox1.TabIndex = 61
+        Me.CheckBox1.Text = "Ortalama Vade Hesaplansın"
+        Me.CheckBox1.UseVisualStyleBackColor = True
+        '
+        'CHIDEVIR
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(381, 232)
+        Me.Controls.Add(Me.CheckBox1)
+        Me.Controls.Add(Me.MaskEdBox1)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Combo1)
+        Me.Controls.Add(Me.Combo2)
+        Me.Controls.Add(Me.Combo3)
+        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.StatusStrip1)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.Controls.Add(Me.Label16)
+        Me.Name = "CHIDEVIR"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Cari Hesap İşlemleri Devri"
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Combo3 As System.Windows.Forms.ComboBox
+    Friend WithEvents Combo2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Combo1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents MaskEdBox1 As WindowsApplication1.OzelDateTimePicker
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+End Class

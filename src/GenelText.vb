@@ -1,0 +1,27 @@
+Imports Microsoft.VisualBasic.Strings
+Imports Microsoft.VisualBasic.Interaction
+Public Class GenelText
+    Inherits System.Windows.Forms.TextBox
+
+    ''' <summary>
+    ''' Contents are selected whether focus comes by Tab or by click.
+    ''' </summary>
+    Protected Overrides Sub OnEnter(ByVal e As EventArgs)
+        SelectAll()
+    End Sub
+
+    Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
+        SelectAll()
+    End Sub
+    Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
+        MyBase.OnKeyPress(e)
+        Dim KeyAscii As Integer = Asc(e.KeyChar)
+        Select Case KeyAscii
+            ' Enter is swallowed and sent as Tab to move to the next control.
+            Case 13 'Enter
+                e.Handled = True
+                SendKeys.Send("{TAB}")
+
+        End Select
+    End Sub
+End Class

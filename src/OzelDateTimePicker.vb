@@ -1,0 +1,26 @@
+Imports Microsoft.VisualBasic.Strings
+Imports Microsoft.VisualBasic.Interaction
+Public Class OzelDateTimePicker
+    Inherits System.Windows.Forms.DateTimePicker
+    Public Sub New()
+        Format = DateTimePickerFormat.Long
+    End Sub
+    Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
+        MyBase.OnKeyPress(e)
+        Dim KeyAscii As Integer = Asc(e.KeyChar)
+        Select Case KeyAscii
+
+            ' Enter is swallowed and sent as Tab to move to the next control.
+            Case 13 'Enter
+                e.Handled = True
+                SendKeys.Send("{TAB}")
+
+            ' Space sets the picker to today's date.
+            Case 32
+                Text = Today.Date
+                e.Handled = True
+
+        End Select
+    End Sub
+
+End Class
