@@ -106,6 +106,16 @@ Public Module Ui
         Return opened
     End Function
 
+    ''' <summary>Opens the task, runs the action on its window, then closes what is still open; returns the messages shown.</summary>
+    Public Function InTask(Of T As Form)(ByVal text As String, ByVal action As Action(Of T)) As List(Of String)
+        Dim f As T = OpenTask(text)
+        Return MessagesOf(
+            Sub()
+                action(f)
+                If Not f.IsDisposed Then f.Close()
+            End Sub)
+    End Function
+
     ''' <summary>Adds a company through 11 - Şirket Açılış > Ekle, unless the code is already there.</summary>
     Public Function Company(ByVal code As String) As String
         LoggedIn()

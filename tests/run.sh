@@ -24,7 +24,7 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 dotnet build tests/WindowsApplication1.Tests.vbproj -nologo -v q || exit 1
 runner=$(find ~/.nuget/packages/xunit.runner.console -name xunit.console.exe -path '*net48*' | sort | tail -1)
-LANG=tr_TR.UTF-8 MONO_IOMAP=all mono "$runner" tests/bin/Debug/net48/WindowsApplication1.Tests.dll -parallel none -noshadow -xml "$STANDIN_DATA/results.xml" 2>&1 | tee "$STANDIN_DATA/results.txt"
+LANG=tr_TR.UTF-8 MONO_IOMAP=all mono "$runner" tests/bin/Debug/net48/WindowsApplication1.Tests.dll -parallel none -noshadow -noappdomain -xml "$STANDIN_DATA/results.xml" 2>&1 | tee "$STANDIN_DATA/results.txt"
 line=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' "$STANDIN_DATA/results.txt" | tail -1)
 total=$(echo "$line" | sed 's/Total: \([0-9]*\).*/\1/')
 errors=$(echo "$line" | sed 's/.*Errors: \([0-9]*\).*/\1/')
