@@ -100,6 +100,21 @@ Public Class MDIForm1
     End Sub
 
     ''' <summary>
+    ''' Tries Notepad on drive C first, then on drive D, as the calculator does.
+    ''' </summary>
+    Private Sub NotDefteriToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotDefteriToolStripMenuItem.Click
+        Try
+            Process.Start("C:\Windows\System32\notepad.exe")
+        Catch ex As Exception
+            Try
+                Process.Start("D:\Windows\System32\notepad.exe")
+            Catch ex2 As Exception
+
+            End Try
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The menu, toolbar and side panel are hidden before the login dialog opens. ShowDialog blocks
     ''' until that dialog closes.
     ''' </summary>
