@@ -112,9 +112,9 @@ Public Class STIDEVIR
                 NoDeger = Trim(NoDeger)
         End Select
 
-        ' Runs the same query as NoDeger, so the entry and exit slips of one run start from the
-        ' same number.
-        Evrak = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & hgd & "].[StokIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = 'Stok Giriş Fişi')")
+        ' Exit slips are numbered from the highest series D exit slip, as entry slips are from the
+        ' highest entry slip.
+        Evrak = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & hgd & "].[StokIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = 'Stok Çıkış Fişi')")
         Evrak = Evrak + 1
         Select Case Len(Trim(Evrak)) - 1
             Case 0
@@ -134,10 +134,10 @@ Public Class STIDEVIR
         While okuyucu.Read
             SevkMiktar = 0
             Try
-                ' Quantity-weighted average of SevkMiktar over priced entries in the SIRKETKODU
-                ' schema, rounded to a whole number. Entries (2 x 10) and (5 x 30) give 170/40 =
+                ' Quantity-weighted average of SevkMiktar over priced entries in the source
+                ' company's schema, rounded to a whole number. Entries (2 x 10) and (5 x 30) give 170/40 =
                 ' 4.25, stored as 4. Any failure leaves 0.
-                SevkMiktar = ClassFunction.Tablodanbak("Select isnull(sum(SevkMiktar*Miktar)/Sum(Miktar),0) as BirimValor from " + SIRKETKODU + ".StokIslemleri where (IslemTuru='Giriş') and (Tutar>0) and MalKodu='" + Trim(okuyucu("MalKodu").ToString).Replace("'", "''") + "'")
+                SevkMiktar = ClassFunction.Tablodanbak("Select isnull(sum(SevkMiktar*Miktar)/Sum(Miktar),0) as BirimValor from [" + hgd1 + "].StokIslemleri where (IslemTuru='Giriş') and (Tutar>0) and MalKodu='" + Trim(okuyucu("MalKodu").ToString).Replace("'", "''") + "'")
                 SevkMiktar = FormatNumber(SevkMiktar, 0)
             Catch ex As Exception
 

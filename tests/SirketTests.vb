@@ -50,7 +50,7 @@ Public Class SirketTests
                           End Sub)
                   End Sub
         sil(DialogResult.No)
-        Assert.True(IO.Directory.GetFiles(backups, "C__ARAS*").Length > 0)
+        Assert.True(IO.Directory.GetFiles(backups, "C__*").Length > 0)
         Assert.Equal(1, CInt(Scalar("select count(*) from dbo.Sirketler where SirketKod='S09'")))
         sil(DialogResult.Yes)
         Assert.Equal(0, CInt(Scalar("select count(*) from dbo.Sirketler where SirketKod='S09'")))

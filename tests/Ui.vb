@@ -111,8 +111,11 @@ Public Module Ui
         Dim f As T = OpenTask(text)
         Return MessagesOf(
             Sub()
-                action(f)
-                If Not f.IsDisposed Then f.Close()
+                Try
+                    action(f)
+                Finally
+                    If Not f.IsDisposed Then f.Close()
+                End Try
             End Sub)
     End Function
 

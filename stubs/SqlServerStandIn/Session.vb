@@ -149,7 +149,7 @@ Public Class Session
     Public Sub Execute(ByVal sql As String, ByVal parameters As Dictionary(Of String, Object), ByVal reply As TokenWriter, ByVal doneToken As Byte)
         Try
             If SystemStatement(sql, reply) Then Return
-            Dim text As String = Translate(sql, BlankDates(sql, parameters))
+            Dim text As String = Translate(sql, Assigned(sql, parameters))
             Using cmd As New NpgsqlCommand(text, Pg)
                 cmd.CommandTimeout = 0
                 Using reader As NpgsqlDataReader = cmd.ExecuteReader()
@@ -172,10 +172,12 @@ Public Class Session
     End Sub
 
     ''' <summary>
-    ''' SQL Server reads a blank string as 1900-01-01 where a datetime column takes it. In an
-    ''' INSERT ... VALUES of parameters, blank values bound for date columns are given that date.
+    ''' SQL Server converts a value to the column it is assigned to: a blank string bound for a
+    ''' datetime column is 1900-01-01, a date bound for a character column is its default text
+    ''' (style 0) cut to the column's length. In an INSERT ... VALUES of parameters, the values are
+    ''' converted so before PostgreSQL sees them.
     ''' </summary>
-    Private Function BlankDates(ByVal sql As String, ByVal parameters As Dictionary(Of String, Object)) As Dictionary(Of String, Object)
+    Private Function Assigned(ByVal sql As String, ByVal parameters As Dictionary(Of String, Object)) As Dictionary(Of String, Object)
         If parameters Is Nothing Then Return Nothing
         Dim m As Match = Regex.Match(sql, "^\s*INSERT\s+INTO\s+(.+?)\s*\((.*?)\)\s*VALUES\s*\((.*)\)\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         If Not m.Success Then Return parameters
@@ -185,10 +187,17 @@ Public Class Session
         Dim result As New Dictionary(Of String, Object)(parameters, StringComparer.OrdinalIgnoreCase)
         Using cmd As New NpgsqlCommand(Translate("SELECT " & m.Groups(2).Value & " FROM " & m.Groups(1).Value & " WHERE 1=0", Nothing), Pg)
             Using reader As NpgsqlDataReader = cmd.ExecuteReader()
+                Dim schema = reader.GetColumnSchema()
                 For k As Integer = 0 To columns.Length - 1
                     Dim name As String = values(k).Trim
-                    If reader.GetFieldType(k) Is GetType(DateTime) AndAlso result.ContainsKey(name) AndAlso TypeOf result(name) Is String AndAlso CStr(result(name)).Trim = "" Then
+                    If Not result.ContainsKey(name) Then Continue For
+                    Dim value As Object = result(name)
+                    If reader.GetFieldType(k) Is GetType(DateTime) AndAlso TypeOf value Is String AndAlso CStr(value).Trim = "" Then
                         result(name) = New DateTime(1900, 1, 1)
+                    ElseIf reader.GetFieldType(k) Is GetType(String) AndAlso TypeOf value Is DateTime AndAlso schema(k).ColumnSize.HasValue Then
+                        Dim text As String = CDate(value).ToString("MMM dd yyyy h:mmtt", CultureInfo.InvariantCulture)
+                        If text(4) = "0"c Then text = text.Remove(4, 1).Insert(4, " ")
+                        result(name) = text.Substring(0, Math.Min(text.Length, schema(k).ColumnSize.Value))
                     End If
                 Next
             End Using
