@@ -12,4 +12,39 @@ Public Class BaslangicTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AnaPencereMenuleriCalisir()
+        LoggedIn()
+        Dim a As Form = OpenTask("44 - Şirketlerarası Cari Hesap Kartları Transferi")
+        Dim b As Form = OpenTask("45 - Şirketlerarası Stok Kartları Transferi")
+        Run(Sub()
+                Dim m As MDIForm1 = MyProject.Forms.MDIForm1
+                m.ToolBarToolStripMenuItem.PerformClick()
+                Assert.False(m.ToolStrip.Visible)
+                m.ToolBarToolStripMenuItem.PerformClick()
+                Assert.True(m.ToolStrip.Visible)
+                m.StatusBarToolStripMenuItem.PerformClick()
+                Assert.False(m.StatusStrip.Visible)
+                m.StatusBarToolStripMenuItem.PerformClick()
+                m.SolPanelToolStripMenuItem.PerformClick()
+                Assert.False(m.Panel1.Visible)
+                m.SolPanelToolStripMenuItem.PerformClick()
+                Assert.True(m.Panel1.Visible)
+                GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.Tab2, New Object() {EventArgs.Empty})
+                Assert.True(m.TreeView2.Visible And Not m.TreeView1.Visible)
+                m.ToolStripButton1.PerformClick()
+                Assert.True(m.TreeView1.Visible And Not m.TreeView2.Visible)
+                m.TileVerticalToolStripMenuItem.PerformClick()
+                Assert.Equal(a.Top, b.Top)
+                Assert.NotEqual(a.Left, b.Left)
+                m.TileHorizontalToolStripMenuItem.PerformClick()
+                Assert.Equal(a.Left, b.Left)
+                Assert.NotEqual(a.Top, b.Top)
+                m.OptionsToolStripMenuItem.PerformClick()
+                m.NotDefteriToolStripMenuItem.PerformClick()
+                m.CloseAllToolStripMenuItem.PerformClick()
+                Assert.Empty(m.MdiChildren)
+            End Sub)
+    End Sub
+
 End Class
