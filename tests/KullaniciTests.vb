@@ -66,6 +66,7 @@ Public Class KullaniciTests
         Assert.Equal({"Kullanıcı Kodu veya Şifre Hatalı!"}, Giris("SIFRE1", ""))
         Assert.Empty(Giris("SIFRE1", "çok gizli"))
         Assert.Equal("SIFRE1", KULLANICI)
+        Assert.Empty(Giris("ARAS", ""))
     End Sub
 
     <Fact>
