@@ -38,8 +38,12 @@ Public Class LoginForm1
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' The dialog opens from MDIForm1's Load, before the main window is shown, so the program is
+    ''' ended here rather than by closing its windows.
+    ''' </summary>
     Private Sub Cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel.Click
-        Application.Exit()
+        End
     End Sub
 
 End Class
