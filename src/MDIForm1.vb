@@ -134,7 +134,7 @@ Public Class MDIForm1
         Sec()
     End Sub
 
-    Private Sub Tab2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tab2.Click
+    Private Sub Tab2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tab2.Click, ToolStripButton2.Click
         TreeView2.Visible = True
         TreeView1.Visible = False
         Panel2.Visible = False

@@ -17,7 +17,7 @@ Public Class OzelDateTimePicker
 
             ' Space sets the picker to today's date.
             Case 32
-                Text = Today.Date
+                Value = Today
                 e.Handled = True
 
         End Select

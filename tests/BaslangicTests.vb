@@ -30,7 +30,7 @@ Public Class BaslangicTests
                 Assert.False(m.Panel1.Visible)
                 m.SolPanelToolStripMenuItem.PerformClick()
                 Assert.True(m.Panel1.Visible)
-                GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.Tab2, New Object() {EventArgs.Empty})
+                m.ToolStripButton2.PerformClick()
                 Assert.True(m.TreeView2.Visible And Not m.TreeView1.Visible)
                 m.ToolStripButton1.PerformClick()
                 Assert.True(m.TreeView1.Visible And Not m.TreeView2.Visible)

@@ -172,6 +172,18 @@ Public Class DevirTests
         Assert.Equal("100,100,101,1,9", Numaralar("R01", "FisNo"))
     End Sub
 
+    ''' <summary>Space in a date box sets today's date; the window stays open.</summary>
+    <Fact>
+    Public Sub TarihKutusundaBoslukBugunuVerir()
+        InTask(Of MUHFISNODUZENLEME)("51 - Muhasebe Fiş No Düzenleme",
+            Sub(f)
+                f.MaskEdBox1.Value = New Date(2024, 3, 1)
+                GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.MaskEdBox1, New Object() {New KeyPressEventArgs(" "c)})
+                Assert.Equal(Today, f.MaskEdBox1.Value.Date)
+                Assert.True(f.Visible)
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub MaddeNumaralariDuzenlenir()
         Dim sirket As String = Company("R02")
