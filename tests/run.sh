@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Builds the program and its tests, starts the SQL Server stand-in on a fresh data folder and
-# runs the tests under Xvfb with Mono, in Turkish; ends with "N passed, N failed".
+# runs the tests under a fresh Xvfb with Mono, in Turkish; ends with "N passed, N failed".
 set -uo pipefail
 top=$(cd "$(dirname "$0")/.." && pwd)
 cd "$top"
@@ -16,12 +16,11 @@ cleanup() {
 }
 trap cleanup EXIT
 bash stubs/start-sqlserver.sh || exit 1
-if [ -z "${DISPLAY:-}" ]; then
-  Xvfb :98 -screen 0 1280x1024x24 >/dev/null 2>&1 &
-  xvfb=$!
-  export DISPLAY=:98
-  sleep 1
-fi
+Xvfb -displayfd 1 -screen 0 1280x1024x24 >"$STANDIN_DATA/display" 2>/dev/null &
+xvfb=$!
+for i in $(seq 30); do [ -s "$STANDIN_DATA/display" ] && break; sleep 1; done
+[ -s "$STANDIN_DATA/display" ] || { echo "Xvfb did not start"; echo "0 passed, 1 failed"; exit 1; }
+export DISPLAY=:$(head -1 "$STANDIN_DATA/display")
 dotnet build tests/WindowsApplication1.Tests.vbproj -nologo -v q || exit 1
 runner=$(find ~/.nuget/packages/xunit.runner.console -name xunit.console.exe -path '*net48*' | sort | tail -1)
 LANG=tr_TR.UTF-8 MONO_IOMAP=all mono "$runner" tests/bin/Debug/net48/WindowsApplication1.Tests.dll -parallel none -noshadow -noappdomain -xml "$STANDIN_DATA/results.xml" 2>&1 | tee "$STANDIN_DATA/results.txt"
