@@ -32,7 +32,7 @@ Public Class DataGridViewEx
     ''' </summary>
     Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
         If e.KeyCode = Keys.Enter Then
-            Return ProcessTabKey(e.KeyCode)
+            Return ProcessTabKey(e.KeyData)
         Else
             Return MyBase.ProcessDataGridViewKey(e)
         End If

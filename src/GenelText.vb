@@ -7,10 +7,12 @@ Public Class GenelText
     ''' Contents are selected whether focus comes by Tab or by click.
     ''' </summary>
     Protected Overrides Sub OnEnter(ByVal e As EventArgs)
+        MyBase.OnEnter(e)
         SelectAll()
     End Sub
 
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
+        MyBase.OnGotFocus(e)
         SelectAll()
     End Sub
     Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)

@@ -74,7 +74,7 @@ Public Class KULLANICIAYARLARITRANSFERI
         End If
 
         If Check2.Checked = True Then
-            ClassFunction.TablodaInsertDeleteUpdate("delete from dbo.RAPORSECIM where Kullanan ='" & SqlMetni(Combo2.Text) & "'")
+            ClassFunction.TablodaInsertDeleteUpdate("delete from dbo.RAPORSECIM where Kullanan ='" & SqlMetni(Trim(Combo2.Text)) & "'")
 
             '''''''''''''''''''''''''''''  RAPOR SEÇİM  '''''''''''''''''''''''''''''''''''''''''''    
             Dim sqlBaglanti1 As New SqlConnection(CONNECTION)

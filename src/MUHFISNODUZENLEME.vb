@@ -127,7 +127,7 @@ Public Class MUHFISNODUZENLEME
     End Sub
 
     Private Function TARIHFORMATI(ByVal Tarih As Date) As String
-        TARIHFORMATI = Tarih.Year & "." & Tarih.Month.ToString & "." & Tarih.Day
+        TARIHFORMATI = Format(Tarih, "yyyyMMdd")
     End Function
 
     Private Sub Combo2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combo2.SelectedIndexChanged

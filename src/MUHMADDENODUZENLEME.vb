@@ -129,9 +129,9 @@ Public Class MUHMADDENODUZENLEME
     End Sub
 
     Private Function TARIHFORMATI(ByVal Tarih As Date) As String
-        ' The date is built as year.month.day without zero padding, for example 2024.3.5. Both
-        ' ends of the range are inclusive.
-        TARIHFORMATI = Tarih.Year & "." & Tarih.Month.ToString & "." & Tarih.Day
+        ' The date is built as yyyyMMdd, for example 20240305, which SQL Server reads the same
+        ' whatever the login's date order. Both ends of the range are inclusive.
+        TARIHFORMATI = Format(Tarih, "yyyyMMdd")
     End Function
 
     Private Sub Combo2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combo2.SelectedIndexChanged

@@ -7,10 +7,8 @@ Public Class NumericText
     Public Sub New()
         TextAlign = HorizontalAlignment.Right
     End Sub
-    ''' <summary>
-    ''' The base method is not called, so KeyDown handlers on this box never run.
-    ''' </summary>
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+        MyBase.OnKeyDown(e)
         Dim Key As Keys = e.KeyCode
         If e.KeyCode = Keys.Enter Then
             e.Handled = True
@@ -52,6 +50,7 @@ Public Class NumericText
     ''' that text. Text that fails CDbl is left unchanged.
     ''' </summary>
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+        MyBase.OnTextChanged(e)
         Try
 
             If Text = "" Then Exit Sub
@@ -75,8 +74,10 @@ Public Class NumericText
         Catch ex As Exception
 
         End Try
+        MyBase.OnLeave(e)
     End Sub
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
+        MyBase.OnGotFocus(e)
         SelectAll()
     End Sub
 End Class

@@ -25,9 +25,10 @@ Public Class SIRKETACILIS
     End Sub
 
     Private Sub DeleteToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteToolStripButton.Click
-        ' Any failing statement below is skipped and the next one still runs, so a company
-        ' missing some of these tables still loses the rest, and the success message always
-        ' appears.
+        If dataGridView1.CurrentRow Is Nothing Then MsgBox("Lütfen Şirket Seçiniz!", vbCritical, "ARAS") : Exit Sub
+        ' A failing drop below is skipped and the next one still runs, so a company missing some
+        ' of these tables still loses the rest. A failing backup, login removal or row delete
+        ' stops the deletion with its error.
         On Error Resume Next
 
         ' Column 0 is SirketKod. The same value serves as schema, login, database user and
@@ -41,6 +42,7 @@ Public Class SIRKETACILIS
             ' question is answered No. With INIT, a later backup with the same user and date
             ' string overwrites the file.
             ClassFunction.TablodaInsertDeleteUpdate("BACKUP DATABASE ARAS TO disk='C:\" & Replace(KULLANICI, "'", "''") & Now.Date & "' with init")
+            If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
 
             Dim Soru2 As Integer
             Soru2 = MsgBox(Trim(sirketad) & " Şirketine Ait Tüm Tablolar Silinecektir. Emin Misiniz?", vbQuestion + vbYesNo, "ARAS")
@@ -103,15 +105,18 @@ Public Class SIRKETACILIS
                 ClassFunction.TablodaInsertDeleteUpdate("drop table [" & sema & "].[EYLEMVEGOREVLER]")
                 ClassFunction.TablodaInsertDeleteUpdate("drop table [" & sema & "].[CRMKOD]")
 
+                Err.Clear()
                 ' Single quotes are doubled because the code is embedded in a quoted string
                 ' literal.
                 ClassFunction.TablodaInsertDeleteUpdate("exec sp_revokedbaccess '" & Replace(Trim(sirketad), "'", "''") & "'")
+                If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
                 ClassFunction.TablodaInsertDeleteUpdate("exec sp_droplogin '" & Replace(Trim(sirketad), "'", "''") & "'")
+                If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
 
                 ' The Sirketler row is removed last, after the tables and login, so the
-                ' company still appears in the list until every earlier step has been
-                ' attempted.
+                ' company stays in the list when an earlier step fails.
                 ClassFunction.TablodaInsertDeleteUpdate("delete from dbo.Sirketler where SirketKod='" & Replace(Trim(sirketad), "'", "''") & "'")
+                If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
                 MsgBox("Şirket Bilgileri Başarı İle Silinmiştir..!", vbCritical, "ARAS")
                 Listele()
             End If

@@ -100,7 +100,10 @@ Public Class KullaniciTests
         InTask(Of ONDALIKTANIMLAR)("31 - Ondalık Tanımlar",
             Sub(f)
                 Pick(f.Combo1, sirket)
+                Dim degisen As New List(Of String)
+                AddHandler f.Text1.TextChanged, Sub() degisen.Add(f.Text1.Text)
                 f.Text1.Text = "3" : f.Text2.Text = "4" : f.Text3.Text = "2"
+                Assert.Equal({"3"}, degisen)
                 f.Button1.PerformClick()
             End Sub)
         Assert.Equal("4", Scalar("select Tanim from dbo.TANIMLAR where SirketKod='O01' and IslemTuru='Ondalık' and TanimTuru='Fiyat'"))

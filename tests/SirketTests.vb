@@ -5,6 +5,7 @@ Public Class SirketTests
     Public Sub SirketEklenirVeListelenir()
         Company("S01")
         Assert.Equal(1, CInt(Scalar("select count(*) from sysusers where name='S01'")))
+        Assert.False(CBool(Scalar("select rolsuper from pg_roles where rolname='S01'")))
         Assert.Equal(0, CInt(Scalar("select count(*) from [S01].[CariHesapKartlari]")))
         Dim list As SIRKETACILIS = OpenTask("11 - Şirket Açılış")
         Run(Sub()
@@ -33,10 +34,16 @@ Public Class SirketTests
         Assert.Equal(0, CInt(Scalar("select count(*) from dbo.Sirketler where SirketKod='S02'")))
     End Sub
 
-    ''' <summary>Two questions; the backup is written after the first, and No to the second keeps the company.</summary>
+    ''' <summary>Two questions; the backup is written after the first, and No to the second keeps the company. With no row chosen nothing is asked.</summary>
     <Fact>
     Public Sub SirketSilinir()
         Company("S09")
+        Dim secilmedi As List(Of String) = InTask(Of SIRKETACILIS)("11 - Şirket Açılış",
+            Sub(f)
+                f.dataGridView1.CurrentCell = Nothing
+                f.DeleteToolStripButton.PerformClick()
+            End Sub)
+        Assert.Equal({"Lütfen Şirket Seçiniz!"}, secilmedi)
         Dim backups As String = IO.Path.Combine(Environment.GetEnvironmentVariable("STANDIN_DATA"), "backups")
         Dim sil = Sub(ikinci As DialogResult)
                       Dim list As SIRKETACILIS = OpenTask("11 - Şirket Açılış")

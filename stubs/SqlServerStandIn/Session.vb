@@ -207,7 +207,7 @@ Public Class Session
 
     ''' <summary>
     ''' The statements PostgreSQL has no form for: system procedures, CREATE DATABASE, USE and
-    ''' BACKUP DATABASE. Logins are PostgreSQL roles; a database user is a row of
+    ''' BACKUP DATABASE. Logins are PostgreSQL roles, sysadmin members superusers; a database user is a row of
     ''' sqlserver.sysusers with a schema of its name.
     ''' </summary>
     Private Function SystemStatement(ByVal sql As String, ByVal reply As TokenWriter) As Boolean
@@ -220,7 +220,7 @@ Public Class Session
             Dim user As String = If(args.Count > 0, args(0), "")
             Select Case m.Groups(2).Value.ToLowerInvariant
                 Case "sp_addlogin" : Run("create role " & QuoteExact(user) & " login")
-                Case "sp_addsrvrolemember" : Run("select 1 from pg_roles where rolname=" & Literal(user), True)
+                Case "sp_addsrvrolemember" : Run("alter role " & QuoteExact(user) & If(args.Count > 1 AndAlso args(1).ToLowerInvariant = "sysadmin", " superuser", " login"))
                 Case "sp_grantdbaccess"
                     If args.Count > 1 Then user = args(1)
                     Run("insert into sqlserver.sysusers values (" & Literal(user) & "); create schema " & Quote(user))
