@@ -5,7 +5,7 @@ Imports System.Data.SqlClient
 ''' </summary>
 Public Class KARMAKOLITRANSFERI
 
-     Private Sub CHKTRANSFERI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+     Private Sub KARMAKOLITRANSFERI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
           Dim baglan As SqlConnection = New SqlConnection(CONNECTION)
           If baglan.State = ConnectionState.Closed Then baglan.Open()

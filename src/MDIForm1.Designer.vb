@@ -30,7 +30,7 @@ Partial Class MDIForm1
         Me.StatusBarToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SolPanelToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.OptionsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HesapMakinesiToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.NotDefteriToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.WindowsMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.CascadeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -132,16 +132,16 @@ Partial Class MDIForm1
         '
         'ToolsMenu
         '
-        Me.ToolsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OptionsToolStripMenuItem, Me.NotDefteriToolStripMenuItem})
+        Me.ToolsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HesapMakinesiToolStripMenuItem, Me.NotDefteriToolStripMenuItem})
         Me.ToolsMenu.Name = "ToolsMenu"
         Me.ToolsMenu.Size = New System.Drawing.Size(53, 20)
         Me.ToolsMenu.Text = "&Araçlar"
         '
-        'OptionsToolStripMenuItem
+        'HesapMakinesiToolStripMenuItem
         '
-        Me.OptionsToolStripMenuItem.Name = "OptionsToolStripMenuItem"
-        Me.OptionsToolStripMenuItem.Size = New System.Drawing.Size(158, 22)
-        Me.OptionsToolStripMenuItem.Text = "&Hesap Makinesi"
+        Me.HesapMakinesiToolStripMenuItem.Name = "HesapMakinesiToolStripMenuItem"
+        Me.HesapMakinesiToolStripMenuItem.Size = New System.Drawing.Size(158, 22)
+        Me.HesapMakinesiToolStripMenuItem.Text = "&Hesap Makinesi"
         '
         'NotDefteriToolStripMenuItem
         '
@@ -396,7 +396,7 @@ Partial Class MDIForm1
     Friend WithEvents CascadeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TileVerticalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TileHorizontalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HesapMakinesiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpToolStripButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
     Friend WithEvents ToolStripStatusLabel As System.Windows.Forms.ToolStripStatusLabel

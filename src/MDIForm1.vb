@@ -3,7 +3,7 @@ Public Class MDIForm1
     ''' <summary>
     ''' Application.Exit closes every open form, including the MDI children.
     ''' </summary>
-    Private Sub ExitToolsStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Application.Exit()
     End Sub
     Private m_ChildFormNumber As Integer = 0
@@ -24,7 +24,7 @@ Public Class MDIForm1
         Me.LayoutMdi(MdiLayout.Cascade)
     End Sub
 
-    Private Sub TileVerticleToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TileVerticalToolStripMenuItem.Click
+    Private Sub TileVerticalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TileVerticalToolStripMenuItem.Click
         Me.LayoutMdi(MdiLayout.TileVertical)
     End Sub
 
@@ -68,7 +68,7 @@ Public Class MDIForm1
     ''' Only the visible tree is resized, and each one uses the same formula as its tab click
     ''' handler. Keep these in step.
     ''' </summary>
-    Private Sub MDIParent1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub MDIForm1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If TreeView1.Visible = True Then
             TreeView1.Height = Panel1.Height - Tab1.Height - Tab2.Height - Panel2.Height - Panel3.Height
         End If
@@ -85,7 +85,7 @@ Public Class MDIForm1
     ''' Tries the calculator on drive C first, then on drive D. If both fail, nothing is shown to
     ''' the user.
     ''' </summary>
-    Private Sub OptionsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionsToolStripMenuItem.Click
+    Private Sub HesapMakinesiToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HesapMakinesiToolStripMenuItem.Click
         Try
             Dim s4 As String = "C:\Windows\System32\Calc.exe"
             Process.Start(s4)
@@ -118,7 +118,7 @@ Public Class MDIForm1
     ''' The menu, toolbar and side panel are hidden before the login dialog opens. ShowDialog blocks
     ''' until that dialog closes.
     ''' </summary>
-    Private Sub MDIParent1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MDIForm1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         MenuStrip.Visible = False
         ToolStrip.Visible = False

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Public Class STIDEVIR
-    Private Sub CHIDEVIR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub STIDEVIR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim conn As New SqlConnection(CONNECTION)
         Dim cmd As SqlCommand

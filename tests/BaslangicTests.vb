@@ -40,7 +40,7 @@ Public Class BaslangicTests
                 m.TileHorizontalToolStripMenuItem.PerformClick()
                 Assert.Equal(a.Left, b.Left)
                 Assert.NotEqual(a.Top, b.Top)
-                m.OptionsToolStripMenuItem.PerformClick()
+                m.HesapMakinesiToolStripMenuItem.PerformClick()
                 m.NotDefteriToolStripMenuItem.PerformClick()
                 m.CloseAllToolStripMenuItem.PerformClick()
                 Assert.Empty(m.MdiChildren)
