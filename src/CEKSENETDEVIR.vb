@@ -16,7 +16,6 @@ Public Class CEKSENETDEVIR
         command = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", Connection1)
         myreader = command.ExecuteReader
 
-        Dim veri As String = ""
         While myreader.Read()
 
             ' Items are built as "code - name". Button1_Click reads the schema from the leading

@@ -8,7 +8,6 @@ Public Class CHIDEVIR
         If Baglanti.State = ConnectionState.Closed Then Baglanti.Open()
         Dim Komut As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", Baglanti)
         Dim oku As SqlDataReader = Komut.ExecuteReader
-        Dim Bos As String = ""
         Do While oku.Read = True
 
             Combo3.Items.Add(oku.Item("SirketKod").ToString & " - " & oku.Item("SirketAdi").ToString)
@@ -181,7 +180,7 @@ Public Class CHIDEVIR
             Kom.Parameters.AddWithValue("@DegisiklikTarihi", CDate(Now.ToString))
             Kom.Parameters.AddWithValue("@IDHesapKodu", Trim(Oku.Item("HesapKodu").ToString))
 
-            Dim Kayit As Integer = Kom.ExecuteNonQuery
+            Kom.ExecuteNonQuery()
             ' Clearing the parameters is not required for the next row, because a new command is
             ' created on each pass.
             Kom.Parameters.Clear()

@@ -10,7 +10,6 @@ Public Class CHKTRANSFERI
         If CNN.State = ConnectionState.Closed Then CNN.Open()
         Dim SCM As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", CNN)
         Dim SDR As SqlDataReader = SCM.ExecuteReader
-        Dim SSQL As String = ""
 
         Do While SDR.Read
 

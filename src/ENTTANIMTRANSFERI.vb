@@ -12,7 +12,6 @@ Public Class ENTTANIMTRANSFERI
 
         Dim comm As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", baglanti)
         Dim reader As SqlDataReader = comm.ExecuteReader
-        Dim mesaj As String = ""
 
         Do While reader.Read = True
             ' Entries are "code - name"; the transfer reads the code from the start of this text,

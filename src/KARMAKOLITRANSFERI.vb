@@ -11,7 +11,6 @@ Public Class KARMAKOLITRANSFERI
           If baglan.State = ConnectionState.Closed Then baglan.Open()
           Dim komut As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", baglan)
           Dim oku As SqlDataReader = komut.ExecuteReader
-          Dim urunadi As String = ""
           While oku.Read
                ' The button handler parses this exact format, so keep the code first.
                Combo1.Items.Add(oku("SirketKod").ToString & " - " & oku("SirketAdi").ToString)

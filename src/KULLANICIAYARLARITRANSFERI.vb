@@ -5,7 +5,6 @@ Public Class KULLANICIAYARLARITRANSFERI
         Dim sqlBaglanti6 As New SqlConnection(CONNECTION)
         Dim sqlCmd17 As SqlCommand
         Dim sqlDr17 As SqlDataReader
-        Dim sorgu6 As String = ""
 
         If sqlBaglanti6.State = ConnectionState.Closed Then
             sqlBaglanti6.Open()
@@ -55,7 +54,6 @@ Public Class KULLANICIAYARLARITRANSFERI
             Dim sqlBaglanti As New SqlConnection(CONNECTION)
             Dim sqlCmd As SqlCommand
             Dim sqlDr As SqlDataReader
-            Dim sorgu1 As String = ""
 
             If sqlBaglanti.State = ConnectionState.Closed Then
                 sqlBaglanti.Open()
@@ -80,7 +78,6 @@ Public Class KULLANICIAYARLARITRANSFERI
             Dim sqlBaglanti1 As New SqlConnection(CONNECTION)
             Dim sqlCmd1 As SqlCommand
             Dim sqlDr1 As SqlDataReader
-            Dim sorgu2 As String = ""
 
             If sqlBaglanti1.State = ConnectionState.Closed Then
                 sqlBaglanti1.Open()

@@ -87,12 +87,10 @@ Public Class MDIForm1
     ''' </summary>
     Private Sub HesapMakinesiToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HesapMakinesiToolStripMenuItem.Click
         Try
-            Dim s4 As String = "C:\Windows\System32\Calc.exe"
-            Process.Start(s4)
+            Process.Start("C:\Windows\System32\Calc.exe")
         Catch ex As Exception
             Try
-                Dim s4 As String = "D:\Windows\System32\Calc.exe"
-                Process.Start(s4)
+                Process.Start("D:\Windows\System32\Calc.exe")
             Catch ex2 As Exception
 
             End Try

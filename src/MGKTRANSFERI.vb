@@ -10,7 +10,6 @@ Public Class MGKTRANSFERI
         CmbSC = "Select SirketKod,SirketAdi  from [dbo].[Sirketler]"
         SorguSC = New SqlClient.SqlCommand(CmbSC, SQLConnection)
         oReadercmb = SorguSC.ExecuteReader
-        Dim TopSirketAdi As String = ""
         Do While oReadercmb.Read
             ' Both lists get the same "code - name" text, which the transfer and the sameness
             ' check rely on.

@@ -14,7 +14,6 @@ Public Class MHIDEVIR
         End If
         Dim Commandsorgu As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", CN_kopya)
         Dim drMailOku2 As SqlDataReader = Commandsorgu.ExecuteReader
-        Dim stokokut As String = ""
         While drMailOku2.Read
             Me.Combo3.Items.Add(drMailOku2("SirketKod").ToString & " - " & drMailOku2("SirketAdi").ToString)
             Me.Combo2.Items.Add(drMailOku2("SirketKod").ToString & " - " & drMailOku2("SirketAdi").ToString)
@@ -96,14 +95,11 @@ Public Class MHIDEVIR
         maddeNo = maddeNo + 1
         Dim Bak, borctutar, alacaktutar As Double
         Dim IslemTuru As String
-        Dim Evrakno As String
-        Dim fisturu As String
         While drRapor.Read()
             Bak = drRapor("Bakiye").ToString
             borctutar = 0
             alacaktutar = 0
             IslemTuru = ""
-            Evrakno = ""
             ' Zero never arrives because of the <>0 filter. A positive balance becomes a debit and
             ' a negative one a credit; for example, -150 gives Alacak with AlacakTutar 150.
             If Bak > 0 Then
@@ -164,7 +160,7 @@ Public Class MHIDEVIR
             cmd.Parameters.AddWithValue("@Degistiren", KULLANICI)
             cmd.Parameters.AddWithValue("@DegisiklikTarihi", CDate(Now.ToString))
             cmd.Parameters.AddWithValue("@IDHesapKodu", Trim(drRapor("HesapKodu").ToString))
-            Dim LastRow As Integer = cmd.ExecuteNonQuery
+            cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
         End While
         comando.Dispose()

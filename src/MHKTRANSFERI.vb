@@ -17,8 +17,6 @@ Public Class MHKTRANSFERI
 
         Dim Oku As SqlDataReader
         Oku = Komut.ExecuteReader
-        Dim satir As String
-        satir = ""
         While Oku.Read
             Combo1.Items.Add(Oku("SirketKod").ToString + " - " + Oku("SirketAdi").ToString)
             Combo2.Items.Add(Oku("SirketKod").ToString + " - " + Oku("SirketAdi").ToString)

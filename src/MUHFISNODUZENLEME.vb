@@ -14,7 +14,6 @@ Public Class MUHFISNODUZENLEME
         CMD = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", BAGLANTI)
         Dim Sorgu As SqlDataReader
         Sorgu = CMD.ExecuteReader
-        Dim Sirketler As String = ""
         While Sorgu.Read
             Combo1.Items.Add(Sorgu.Item("SirketKod").ToString & " - " & Sorgu.Item("SirketAdi").ToString)
         End While
@@ -82,7 +81,7 @@ Public Class MUHFISNODUZENLEME
                 Dim SQL1 As New SqlCommand("UPDATE [" & company1 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", BAGLANTI1)
                 SQL1.Parameters.AddWithValue("@FisNo", YeniFisno)
                 SQL1.Parameters.AddWithValue("@Row_ID", Trim(Sorgu.Item("Row_ID").ToString))
-                Dim kayit2 As Integer = SQL1.ExecuteNonQuery
+                SQL1.ExecuteNonQuery()
                 SQL1.Parameters.Clear()
                 SQL1.Dispose()
             Else
@@ -103,7 +102,7 @@ Public Class MUHFISNODUZENLEME
                 Dim SQL1 As New SqlCommand("UPDATE [" & company1 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", BAGLANTI1)
                 SQL1.Parameters.AddWithValue("@FisNo", YeniFisno)
                 SQL1.Parameters.AddWithValue("@Row_ID", Trim(Sorgu.Item("Row_ID").ToString))
-                Dim kayit2 As Integer = SQL1.ExecuteNonQuery
+                SQL1.ExecuteNonQuery()
                 SQL1.Parameters.Clear()
                 SQL1.Dispose()
 

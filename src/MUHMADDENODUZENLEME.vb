@@ -4,13 +4,11 @@ Public Class MUHMADDENODUZENLEME
     Private Sub MUHMADDENODUZENLEME_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim CONNECTION1 As New SqlConnection(CONNECTION)
-        Dim SIRKETLIST As String
         If CONNECTION1.State = ConnectionState.Closed Then CONNECTION1.Open()
         Combo3.Text = "Her Fişe Yeni Madde Numarası"
 
         Dim CMD As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", CONNECTION1)
         Dim DR As SqlDataReader = CMD.ExecuteReader()
-        SIRKETLIST = ""
         While DR.Read()
             Combo1.Items.Add(DR("SirketKod").ToString & " - " & DR("SirketAdi").ToString)
         End While
@@ -85,7 +83,7 @@ Public Class MUHMADDENODUZENLEME
                           "where Row_ID=@Row_ID ", CONNECTION2)
                     CMD3.Parameters.AddWithValue("@MaddeNo", KEYDEGIS)
                     CMD3.Parameters.AddWithValue("@Row_ID", Trim(DR("Row_ID").ToString))
-                    Dim SAY As Integer = CMD3.ExecuteNonQuery()
+                    CMD3.ExecuteNonQuery()
                     CMD3.Parameters.Clear()
                     CMD3.Dispose()
                 Else
@@ -102,7 +100,7 @@ Public Class MUHMADDENODUZENLEME
                                                             "where Row_ID=@Row_ID ", CONNECTION2)
                     CMD6.Parameters.AddWithValue("@MaddeNo", KEYDEGIS)
                     CMD6.Parameters.AddWithValue("@Row_ID", Trim(DR("Row_ID").ToString))
-                    Dim SAY As Integer = CMD6.ExecuteNonQuery()
+                    CMD6.ExecuteNonQuery()
                     CMD6.Parameters.Clear()
                     CMD6.Dispose()
 

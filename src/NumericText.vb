@@ -9,7 +9,6 @@ Public Class NumericText
     End Sub
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
         MyBase.OnKeyDown(e)
-        Dim Key As Keys = e.KeyCode
         If e.KeyCode = Keys.Enter Then
             e.Handled = True
             SendKeys.Send("{TAB}")

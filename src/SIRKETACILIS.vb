@@ -8,9 +8,7 @@ Public Class SIRKETACILIS
         Listele()
     End Sub
     Sub Listele()
-        Dim senet As String = CONNECTION
-
-        Dim cnn As New SqlClient.SqlConnection(senet)
+        Dim cnn As New SqlClient.SqlConnection(CONNECTION)
         Dim da As New SqlDataAdapter("select SirketKod,SirketAdi from dbo.Sirketler", cnn)
 
         Dim ds As New DataSet

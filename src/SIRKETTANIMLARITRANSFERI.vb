@@ -14,7 +14,6 @@ Public Class SIRKETTANIMLARITRANSFERI
         End If
         Dim komut As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", baglanti)
         Dim reader As SqlDataReader = komut.ExecuteReader
-        Dim st As String = ""
         While reader.Read
             ' The code comes first because the click handler reads it back from the first three
             ' characters of the entry.

@@ -5,13 +5,11 @@ Public Class STIDEVIR
         Dim conn As New SqlConnection(CONNECTION)
         Dim cmd As SqlCommand
         Dim okuyucu As SqlDataReader
-        Dim sorgu As String
         If conn.State = ConnectionState.Closed Then
             conn.Open()
         End If
         cmd = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", conn)
         okuyucu = cmd.ExecuteReader
-        sorgu = ""
         While okuyucu.Read
             ' Both lists get the same "Code - Name" text. Button1_Click takes the first three
             ' characters as the schema, so the code must stay first.
@@ -34,7 +32,6 @@ Public Class STIDEVIR
         Dim hgd, hgd1 As Object
         Dim okuyucu As SqlDataReader
         Dim NoDeger, Evrak As String
-        Dim Ekle, Ekle1, Deger8 As Integer
         Dim SevkMiktar As Double
 
         If Combo3.Text = "" Then
@@ -221,7 +218,7 @@ Public Class STIDEVIR
             cmd1.Parameters.AddWithValue("@Degistiren", KULLANICI)
             cmd1.Parameters.AddWithValue("@DegisiklikTarihi", CDate(Now.ToString))
             cmd1.Parameters.AddWithValue("@IDMalKodu", Trim(okuyucu("MalKodu").ToString))
-            Ekle = cmd1.ExecuteNonQuery()
+            cmd1.ExecuteNonQuery()
             cmd1.Parameters.Clear()
 
         End While

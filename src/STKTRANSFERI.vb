@@ -7,7 +7,6 @@ Public Class STKTRANSFERI
         End If
         Dim command As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", baglanti)
         Dim reader As SqlDataReader = command.ExecuteReader
-        Dim Olustur As String = ""
         While reader.Read = True
             ' Both lists get identical "code - name" entries, and the save step reads the code
             ' from this format.

@@ -10,7 +10,6 @@ Public Class TAAHHUTDEVRI
         Dim Komut As New SqlClient.SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", connect)
         Dim dr As SqlClient.SqlDataReader
         dr = Komut.ExecuteReader
-        Dim KP As String = ""
         While dr.Read
             ' Each entry is "code - name". Button1_Click depends on this layout because it reads
             ' the code back with Left(Text, 3).
