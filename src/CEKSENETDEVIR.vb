@@ -35,12 +35,11 @@ Public Class CEKSENETDEVIR
         ' Both lists are DropDownList, so Text stays "" until the user picks an item.
         If Combo1.Text = "" Then
 
-            ' 16 shows the critical icon and 64 the information icon.
-            MsgBox("Lütfen Kaynak Şirket Seçiniz!", 16, "Şirket Adı Kontrolü")
+            MsgBox("Lütfen Kaynak Şirket Seçiniz!", MsgBoxStyle.Critical, "Şirket Adı Kontrolü")
         ElseIf Combo2.Text = "" Then
-            MsgBox("Lütfen İlgili Şirket Seçiniz!", 16, "Şirket Adı Kontrolü")
+            MsgBox("Lütfen İlgili Şirket Seçiniz!", MsgBoxStyle.Critical, "Şirket Adı Kontrolü")
         ElseIf Trim(Combo1.Text) = Trim(Combo2.Text) Then
-            MsgBox("Şirket Kodları Aynı Olamaz!", 64, "Aras")
+            MsgBox("Şirket Kodları Aynı Olamaz!", MsgBoxStyle.Information, "Aras")
         Else
 
             ' Each ticked kind runs as its own statement, in this order. With no box ticked,
@@ -76,7 +75,7 @@ Public Class CEKSENETDEVIR
             End If
 
 
-            MsgBox("İşlem Tamamlanmıştır", 64)
+            MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)
         End If
 
     End Sub

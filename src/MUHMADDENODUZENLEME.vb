@@ -29,12 +29,12 @@ Public Class MUHMADDENODUZENLEME
         Dim SUPERVISOR As String, KEYDEGIS As Double
         Dim TABLO, SIRKETTABLO As Object
         If Combo1.Text = "" Then
-            MsgBox("Lütfen Şirket Seçiniz!", 16, "Şirket Adı Kontrolü")
+            MsgBox("Lütfen Şirket Seçiniz!", MsgBoxStyle.Critical, "Şirket Adı Kontrolü")
             Exit Sub
         End If
         If CheckBox1.Checked = False Then
             If Combo3.Text = "" Then
-                MsgBox("Lütfen Yöntem Seçiniz!", 16, "Yöntem Kontrolü")
+                MsgBox("Lütfen Yöntem Seçiniz!", MsgBoxStyle.Critical, "Yöntem Kontrolü")
                 Exit Sub
             End If
             ' An empty starting number becomes 1.

@@ -68,7 +68,7 @@ Public Class NumericText
             ' "12," becomes "12", and an empty box becomes "0".
             If Microsoft.VisualBasic.Right(Text, 1) = "," Then Text = Microsoft.VisualBasic.Left(Text, Len(Text) - 1)
             If Text = "" Then
-                Text = CStr(0)
+                Text = "0"
             End If
         Catch ex As Exception
 

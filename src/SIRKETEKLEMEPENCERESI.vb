@@ -21,7 +21,7 @@ Public Class SIRKETEKLEMEPENCERESI
             If Trim(DrMasterTestEt("Name").ToString) = "ARAS" Then Sirket = ""
             While DrTestEtTest.Read
                 If Trim(DrTestEtTest("Name").ToString) = Trim(MaskEdBox1.Text) Then
-                    MsgBox("Şirket Kodu Daha Önce Kullanılmıştır!", 16, "Şirket Kodu Kontrolü")
+                    MsgBox("Şirket Kodu Daha Önce Kullanılmıştır!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü")
                     DrMasterTestEt.Close()
                     CnMasterTestEt.Close()
                     CnMasterTestEt.Dispose()
@@ -40,10 +40,10 @@ Public Class SIRKETEKLEMEPENCERESI
         CnMasterTestEt.Dispose()
 
         Sirket = Tablodanbak("Select SirketKod from [dbo].Sirketler where SirketKod='" & Replace(MaskEdBox1.Text, "'", "''") & "'")
-        If Sirket <> vbNullString Then MsgBox("Şirket Kodu Daha Önce Kullanılmıştır!", 16, "Şirket Kodu Kontrolü") : Exit Sub
-        If MaskEdBox1.Text = "" Then MsgBox("Şirket Kodu Boş Geçilemez!", 16, "Şirket Kodu Kontrolü") : Exit Sub
-        If Text2.Text = "" Then MsgBox("Şirket Kısa Adı Boş Geçilemez!", 16, "Şirket Kodu Kontrolü") : Exit Sub
-        If MsgBox(MaskEdBox1.Text & " Nolu Şirket Açılacak. Emin Misiniz?", 36, "ARAS") = 6 Then SIRKETACILISBILGI()
+        If Sirket <> vbNullString Then MsgBox("Şirket Kodu Daha Önce Kullanılmıştır!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü") : Exit Sub
+        If MaskEdBox1.Text = "" Then MsgBox("Şirket Kodu Boş Geçilemez!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü") : Exit Sub
+        If Text2.Text = "" Then MsgBox("Şirket Kısa Adı Boş Geçilemez!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü") : Exit Sub
+        If MsgBox(MaskEdBox1.Text & " Nolu Şirket Açılacak. Emin Misiniz?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "ARAS") = MsgBoxResult.Yes Then SIRKETACILISBILGI()
     End Sub
 
     Private Sub SIRKETACILISBILGI()
@@ -148,7 +148,7 @@ Public Class SIRKETEKLEMEPENCERESI
 
         TablodaInsertDeleteUpdate("insert into dbo.Sirketler ([SirketKod],[SirketAdi],[SirketUzunAdi],[Sifre],[Durumu],[Donemi]) values ('" & sirketkoduMetin & "','" & Replace(Trim(Text2.Text), "'", "''") & "','" & Replace(Trim(Text1.Text), "'", "''") & "','','Aktif','01.01." & Date.Now.Year & "')")
 
-        MsgBox("Şirket Açılış İşlemleri Tamamlanmıştır..!", 16, "ARAS")
+        MsgBox("Şirket Açılış İşlemleri Tamamlanmıştır..!", MsgBoxStyle.Critical, "ARAS")
         Me.Close()
         SIRKETACILIS.Listele()
     End Sub

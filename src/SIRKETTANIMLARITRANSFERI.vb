@@ -39,7 +39,7 @@ Public Class SIRKETTANIMLARITRANSFERI
 
         ' Whole entries are compared, so choosing the same company in both lists is refused before
         ' anything is deleted.
-        If (Trim(Combo1.Text)) = (Trim(Combo2.Text)) Then
+        If Trim(Combo1.Text) = Trim(Combo2.Text) Then
             MsgBox("Şirket Kodları Aynı Olamaz!", MsgBoxStyle.Information, "Aras")
             Exit Sub
         End If
