@@ -48,8 +48,8 @@ Public Class CHIDEVIR
         End If
         ' The first three characters of the "code - name" entry are used as the source schema
         ' name, so company codes are assumed to be exactly three characters long.
-        Dim Sirkettboy1 As String = Microsoft.VisualBasic.Left(Me.Combo3.Text, 3)
-        Dim Sirkettboy2 As String = Microsoft.VisualBasic.Left(Me.Combo2.Text, 3)
+        Dim SirketKodu As String = Microsoft.VisualBasic.Left(Me.Combo3.Text, 3)
+        Dim SirketKodu2 As String = Microsoft.VisualBasic.Left(Me.Combo2.Text, 3)
 
 
         Dim Icerik As String = ""
@@ -58,9 +58,9 @@ Public Class CHIDEVIR
             ' The balance is the sum of 'Borç' minus the sum of 'Alacak' for each account. The
             ' same expression is repeated in the WHERE clause because a column alias cannot be
             ' referenced there. Accounts with a zero balance are never returned.
-            Icerik = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & Sirkettboy1 & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli) - (SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & Sirkettboy1 & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli) AS Bakiye " & " FROM [" & Sirkettboy1 & "].[CariHesapKartlari] D  " & " WHERE (SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & Sirkettboy1 & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli) - (SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & Sirkettboy1 & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli)<>0 " & " GROUP BY  HesapKodu, HesapAdi,HesapKodu, HesapAdi"
+            Icerik = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & SirketKodu & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli) - (SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & SirketKodu & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli) AS Bakiye " & " FROM [" & SirketKodu & "].[CariHesapKartlari] D  " & " WHERE (SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & SirketKodu & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli) - (SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu AND [" & SirketKodu & "].[CariHesapIslemleri].PesinVadeli =@PesinVadeli)<>0 " & " GROUP BY  HesapKodu, HesapAdi,HesapKodu, HesapAdi"
         Else
-            Icerik = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu) - (SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu) AS Bakiye " & " FROM [" & Sirkettboy1 & "].[CariHesapKartlari] D " & " WHERE (SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu) - (SELECT isnull(SUM(Tutar), 0) From [" & Sirkettboy1 & "].[CariHesapIslemleri] WHERE [" & Sirkettboy1 & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & Sirkettboy1 & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu)<>0 " & " GROUP BY  HesapKodu, HesapAdi,HesapKodu, HesapAdi"
+            Icerik = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu) - (SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu) AS Bakiye " & " FROM [" & SirketKodu & "].[CariHesapKartlari] D " & " WHERE (SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Borç' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu) - (SELECT isnull(SUM(Tutar), 0) From [" & SirketKodu & "].[CariHesapIslemleri] WHERE [" & SirketKodu & "].[CariHesapIslemleri].IslemTuru = 'Alacak' AND [" & SirketKodu & "].[CariHesapIslemleri].HesapKodu = D.HesapKodu)<>0 " & " GROUP BY  HesapKodu, HesapAdi,HesapKodu, HesapAdi"
         End If
         Dim Baglanti As SqlConnection = New SqlConnection(CONNECTION)
         If Baglanti.State = ConnectionState.Closed Then Baglanti.Open()
@@ -79,40 +79,40 @@ Public Class CHIDEVIR
         While Oku.Read = True
 
             Dim Bakiye As Double = Oku.Item("Bakiye").ToString
-            Dim Genel As String = ""
-            Dim BakiyeE2 As String = ""
+            Dim IslemTuru As String = ""
+            Dim KaynakEvrakTipi As String = ""
             ' Zero balances are filtered out by the query, so the Else branch only receives
             ' negative balances.
             If Bakiye > 0 Then
-                Genel = "Borç"
-                BakiyeE2 = "Borç Fişi"
+                IslemTuru = "Borç"
+                KaynakEvrakTipi = "Borç Fişi"
             Else
-                Genel = "Alacak"
-                BakiyeE2 = "Alacak Fişi"
+                IslemTuru = "Alacak"
+                KaynakEvrakTipi = "Alacak Fişi"
             End If
 
             ' Debit and credit vouchers are numbered separately. The next number is the highest
             ' IDNo in series 'D' for this voucher type in the target company, plus one.
-            Dim STR As String = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & Sirkettboy2 & "].[CariHesapIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = '" & BakiyeE2 & "')")
+            Dim IdNo As String = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & SirketKodu2 & "].[CariHesapIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = '" & KaynakEvrakTipi & "')")
 
-            STR = STR + 1
+            IdNo = IdNo + 1
 
             ' This pads the number to six digits. For example, a maximum of 41 becomes 42, which
             ' has length 2, so Case 1 gives "000042" and EvrakNo becomes "D000042". Numbers longer
             ' than six digits match no Case and are left unchanged.
-            Select Case Len(Trim(STR)) - 1
+            Select Case Len(Trim(IdNo)) - 1
                 Case 0
-                    STR = "00000" + STR
+                    IdNo = "00000" + IdNo
                 Case 1
-                    STR = "0000" + STR
+                    IdNo = "0000" + IdNo
                 Case 2
-                    STR = "000" + STR
+                    IdNo = "000" + IdNo
                 Case 3
-                    STR = "00" + STR
+                    IdNo = "00" + IdNo
                 Case 4
-                    STR = "0" + STR
+                    IdNo = "0" + IdNo
                 Case 5
-                    STR = Trim(STR)
+                    IdNo = Trim(IdNo)
             End Select
 
             ' The due date defaults to the transfer date. It is replaced only when the average due
@@ -136,7 +136,7 @@ Public Class CHIDEVIR
                 End If
             Catch ex As Exception
             End Try
-            Dim Kom As New SqlCommand("INSERT INTO [" & Sirkettboy2 & "].[CariHesapIslemleri]([EvrakNo], [Seri], [IdNo], [Tarih], [OpsiyonGunu], [VadeTarihi], [IslemTuru], [IslemTipi], [KaynakEvrakTipi], [HesapKodu], [HesapAdi], [DovizTL], [Tutar], [DovizCinsi], [DovizKuru], [DovizTutar], [KDVTutar], [OTVTutar], [IskontoTutar], [PesinVadeli], [KarsiHesapKodu], [KarsiHesapAdi],  [Kod1], [Kod2], [Kod3], [Kod4], [Kod5], [Aciklama], [Kaydeden], [KayitTarihi], [Degistiren], [DegisiklikTarihi], [IDHesapKodu]) " & " VALUES(@EvrakNo, @Seri, @IdNo, @Tarih, @OpsiyonGunu, @VadeTarihi, @IslemTuru, @IslemTipi, @KaynakEvrakTipi, @HesapKodu, @HesapAdi, @DovizTL, @Tutar, @DovizCinsi, @DovizKuru, @DovizTutar, @KDVTutar, @OTVTutar, @IskontoTutar, @PesinVadeli, @KarsiHesapKodu, @KarsiHesapAdi,  @Kod1, @Kod2, @Kod3, @Kod4, @Kod5, @Aciklama, @Kaydeden, @KayitTarihi, @Degistiren, @DegisiklikTarihi, @IDHesapKodu)", Baglanti2)
+            Dim Kom As New SqlCommand("INSERT INTO [" & SirketKodu2 & "].[CariHesapIslemleri]([EvrakNo], [Seri], [IdNo], [Tarih], [OpsiyonGunu], [VadeTarihi], [IslemTuru], [IslemTipi], [KaynakEvrakTipi], [HesapKodu], [HesapAdi], [DovizTL], [Tutar], [DovizCinsi], [DovizKuru], [DovizTutar], [KDVTutar], [OTVTutar], [IskontoTutar], [PesinVadeli], [KarsiHesapKodu], [KarsiHesapAdi],  [Kod1], [Kod2], [Kod3], [Kod4], [Kod5], [Aciklama], [Kaydeden], [KayitTarihi], [Degistiren], [DegisiklikTarihi], [IDHesapKodu]) " & " VALUES(@EvrakNo, @Seri, @IdNo, @Tarih, @OpsiyonGunu, @VadeTarihi, @IslemTuru, @IslemTipi, @KaynakEvrakTipi, @HesapKodu, @HesapAdi, @DovizTL, @Tutar, @DovizCinsi, @DovizKuru, @DovizTutar, @KDVTutar, @OTVTutar, @IskontoTutar, @PesinVadeli, @KarsiHesapKodu, @KarsiHesapAdi,  @Kod1, @Kod2, @Kod3, @Kod4, @Kod5, @Aciklama, @Kaydeden, @KayitTarihi, @Degistiren, @DegisiklikTarihi, @IDHesapKodu)", Baglanti2)
             Kom.Parameters.AddWithValue("@HesapKodu", Trim(Oku.Item("HesapKodu").ToString))
             Kom.Parameters.AddWithValue("@HesapAdi", Trim(Oku.Item("HesapAdi").ToString))
             Kom.Parameters.AddWithValue("@KarsiHesapKodu", "")
@@ -153,18 +153,18 @@ Public Class CHIDEVIR
             Kom.Parameters.AddWithValue("@Aciklama", "Devir İşlemi")
             Kom.Parameters.AddWithValue("@Tarih", CDate(MaskEdBox1.Text))
             Kom.Parameters.AddWithValue("@VadeTarihi", OrtVade)
-            Kom.Parameters.AddWithValue("@EvrakNo", "D" & STR)
+            Kom.Parameters.AddWithValue("@EvrakNo", "D" & IdNo)
             Kom.Parameters.AddWithValue("@Seri", "D")
-            Kom.Parameters.AddWithValue("@IdNo", STR)
+            Kom.Parameters.AddWithValue("@IdNo", IdNo)
             Kom.Parameters.AddWithValue("@IslemTipi", "Devir")
-            Kom.Parameters.AddWithValue("@IslemTuru", Genel)
+            Kom.Parameters.AddWithValue("@IslemTuru", IslemTuru)
             ' The amount is always positive. The direction is carried by IslemTuru.
             Kom.Parameters.AddWithValue("@Tutar", System.Math.Abs(Bakiye))
             Kom.Parameters.AddWithValue("@DovizTL", "TL")
             Kom.Parameters.AddWithValue("@DovizCinsi", " ")
             Kom.Parameters.AddWithValue("@DovizKuru", 0)
             Kom.Parameters.AddWithValue("@DovizTutar", 0)
-            Kom.Parameters.AddWithValue("@KaynakEvrakTipi", BakiyeE2)
+            Kom.Parameters.AddWithValue("@KaynakEvrakTipi", KaynakEvrakTipi)
             Kom.Parameters.AddWithValue("@KDVTutar", 0)
             Kom.Parameters.AddWithValue("@OTVTutar", 0)
             Kom.Parameters.AddWithValue("@IskontoTutar", 0)

@@ -2,22 +2,22 @@ Imports System.Data.SqlClient
 Public Class KULLANICIAYARLARITRANSFERI
 
     Private Sub KULLANICIAYARLARITRANSFERI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim sqlBaglanti6 As New SqlConnection(CONNECTION)
-        Dim sqlCmd17 As SqlCommand
-        Dim sqlDr17 As SqlDataReader
+        Dim sqlBaglanti As New SqlConnection(CONNECTION)
+        Dim sqlCmd As SqlCommand
+        Dim sqlDr As SqlDataReader
 
-        If sqlBaglanti6.State = ConnectionState.Closed Then
-            sqlBaglanti6.Open()
+        If sqlBaglanti.State = ConnectionState.Closed Then
+            sqlBaglanti.Open()
         End If
-        sqlCmd17 = New SqlCommand("Select KullaniciKodu  from [dbo].[Kullanicilar]", sqlBaglanti6)
-        sqlDr17 = sqlCmd17.ExecuteReader
-        While sqlDr17.Read
-            Combo1.Items.Add(sqlDr17.Item("KullaniciKodu").ToString)
-            Combo2.Items.Add(sqlDr17.Item("KullaniciKodu").ToString)
+        sqlCmd = New SqlCommand("Select KullaniciKodu  from [dbo].[Kullanicilar]", sqlBaglanti)
+        sqlDr = sqlCmd.ExecuteReader
+        While sqlDr.Read
+            Combo1.Items.Add(sqlDr.Item("KullaniciKodu").ToString)
+            Combo2.Items.Add(sqlDr.Item("KullaniciKodu").ToString)
 
         End While
-        sqlBaglanti6.Close()
-        sqlBaglanti6.Dispose()
+        sqlBaglanti.Close()
+        sqlBaglanti.Dispose()
     End Sub
 
     Private Function SqlMetni(ByVal deger As String) As String

@@ -13,10 +13,10 @@ Public Class MHIDEVIR
             CN_kopya.Open()
         End If
         Dim Commandsorgu As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", CN_kopya)
-        Dim drMailOku2 As SqlDataReader = Commandsorgu.ExecuteReader
-        While drMailOku2.Read
-            Me.Combo3.Items.Add(drMailOku2("SirketKod").ToString & " - " & drMailOku2("SirketAdi").ToString)
-            Me.Combo2.Items.Add(drMailOku2("SirketKod").ToString & " - " & drMailOku2("SirketAdi").ToString)
+        Dim Oku As SqlDataReader = Commandsorgu.ExecuteReader
+        While Oku.Read
+            Me.Combo3.Items.Add(Oku("SirketKod").ToString & " - " & Oku("SirketAdi").ToString)
+            Me.Combo2.Items.Add(Oku("SirketKod").ToString & " - " & Oku("SirketAdi").ToString)
         End While
         CN_kopya.Close()
         CN_kopya.Dispose()
@@ -89,36 +89,36 @@ Public Class MHIDEVIR
         Dim drRapor As SqlDataReader = comando.ExecuteReader
         ' FisNo and MaddeNo are each read once as MAX+1 in the target schema (1 when it is empty)
         ' and are not changed in the loop, so every inserted row shares them.
-        Dim Bakiye As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(FisNo), 0) AS SonFisNo FROM [" & SirketKodu2 & "].[MuhasebeIslemleri]")
-        Bakiye = Bakiye + 1
+        Dim fisNo As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(FisNo), 0) AS SonFisNo FROM [" & SirketKodu2 & "].[MuhasebeIslemleri]")
+        fisNo = fisNo + 1
         Dim maddeNo As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(MaddeNo), 0) AS SonMaddeNo FROM [" & SirketKodu2 & "].[MuhasebeIslemleri]")
         maddeNo = maddeNo + 1
-        Dim Bak, borctutar, alacaktutar As Double
+        Dim Bakiye, borctutar, alacaktutar As Double
         Dim IslemTuru As String
         While drRapor.Read()
-            Bak = drRapor("Bakiye").ToString
+            Bakiye = drRapor("Bakiye").ToString
             borctutar = 0
             alacaktutar = 0
             IslemTuru = ""
             ' Zero never arrives because of the <>0 filter. A positive balance becomes a debit and
             ' a negative one a credit; for example, -150 gives Alacak with AlacakTutar 150.
-            If Bak > 0 Then
+            If Bakiye > 0 Then
                 IslemTuru = "Borç"
-                borctutar = Math.Abs(Bak)
+                borctutar = Math.Abs(Bakiye)
             Else
                 IslemTuru = "Alacak"
-                alacaktutar = Math.Abs(Bak)
+                alacaktutar = Math.Abs(Bakiye)
             End If
             ' Tutar is stored unsigned; the direction is carried only by IslemTuru and by which of
             ' BorcTutar or AlacakTutar is nonzero.
-            Bak = Math.Abs(Bak)
+            Bakiye = Math.Abs(Bakiye)
             Dim cmd As New SqlCommand("INSERT INTO [" & SirketKodu2 & "].[MuhasebeIslemleri]([HesapKodu], [HesapAdi], [Tarih], [FisNo], [MaddeNo], [VadeTarihi], [Aciklama], [IslemTuru], [FisTipi], [MasrafMerkeziKodu], [MasrafMerkeziAdi], [FisKodu], [Kod1], [Kod2], [Kod3], [EvrakTipi], [EvrakNo], [EvrakTarihi], [EvrakHesapKodu], [EvrakHesapAdi], [Miktar], [Tutar], [BorcTutar], [AlacakTutar], [DovizTL], [DovizCinsi], [DovizKuru], [DovizTutar], [DovizBorcTutar], [DovizAlacakTutar], [Ay], [Kaydeden], [KayitTarihi], [Degistiren], [DegisiklikTarihi], [IDHesapKodu]) " & _
                              " VALUES(@HesapKodu, @HesapAdi, @Tarih, @FisNo, @MaddeNo, @VadeTarihi, @Aciklama, @IslemTuru, @FisTipi, @MasrafMerkeziKodu, @MasrafMerkeziAdi, @FisKodu, @Kod1, @Kod2, @Kod3, @EvrakTipi, @EvrakNo, @EvrakTarihi, @EvrakHesapKodu, @EvrakHesapAdi, @Miktar, @Tutar, @BorcTutar, @AlacakTutar, @DovizTL, @DovizCinsi, @DovizKuru, @DovizTutar, @DovizBorcTutar, @DovizAlacakTutar, @Ay, @Kaydeden, @KayitTarihi, @Degistiren, @DegisiklikTarihi, @IDHesapKodu)", CNyedek)
             cmd.Parameters.AddWithValue("@HesapKodu", Trim(drRapor("HesapKodu").ToString))
             cmd.Parameters.AddWithValue("@HesapAdi", Trim(drRapor("HesapAdi").ToString))
 
 
-            cmd.Parameters.AddWithValue("@FisNo", Bakiye)
+            cmd.Parameters.AddWithValue("@FisNo", fisNo)
             cmd.Parameters.AddWithValue("@MaddeNo", maddeNo)
 
             cmd.Parameters.AddWithValue("@MasrafMerkeziKodu", " ")
@@ -129,7 +129,7 @@ Public Class MHIDEVIR
             cmd.Parameters.AddWithValue("@EvrakTarihi", " ")
             cmd.Parameters.AddWithValue("@EvrakHesapKodu", " ")
             cmd.Parameters.AddWithValue("@EvrakHesapAdi", " ")
-            cmd.Parameters.AddWithValue("@Tutar", Bak)
+            cmd.Parameters.AddWithValue("@Tutar", Bakiye)
             cmd.Parameters.AddWithValue("@Miktar", 0)
             cmd.Parameters.AddWithValue("@BorcTutar", borctutar)
             cmd.Parameters.AddWithValue("@AlacakTutar", alacaktutar)

@@ -20,14 +20,14 @@ Public Class MUHMADDENODUZENLEME
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim ROW1 As String, SIRKETLIST1 As String
+        Dim filtre As String, sorgum As String
         Dim BASTAR As Date, BITTAR As Date
         Dim CMD As SqlCommand
         Dim CONNECTION1, CONNECTION2 As SqlConnection
         Dim DR As SqlDataReader
-        Dim ANAPARABAKIYE, MAHSUP As Double
-        Dim SUPERVISOR As String, KEYDEGIS As Double
-        Dim TABLO, SIRKETTABLO As Object
+        Dim eskimadde, kayit As Double
+        Dim DegerfistipKontrol As String, YeniMaddeno As Double
+        Dim SirketKodu As Object
         If Combo1.Text = "" Then
             MsgBox("Lütfen Şirket Seçiniz!", MsgBoxStyle.Critical, "Şirket Adı Kontrolü")
             Exit Sub
@@ -39,23 +39,23 @@ Public Class MUHMADDENODUZENLEME
             End If
             ' An empty starting number becomes 1.
             If Text5.Text = "" Then Text5.Text = "1"
-            ROW1 = ""
+            filtre = ""
             If Trim(Combo2.Text) <> "" Then
-                ROW1 = " and FisTipi = @FisTipi"
+                filtre = " and FisTipi = @FisTipi"
             Else
-                ROW1 = ""
+                filtre = ""
             End If
             ' The schema is taken as the first three characters of the "code - name" entry, so
             ' company codes are expected to be three characters long. A "]" is doubled to keep the
             ' bracketed name intact.
-            TABLO = Replace(Strings.Left(Combo1.Text, 3), "]", "]]")
+            SirketKodu = Replace(Strings.Left(Combo1.Text, 3), "]", "]]")
             BASTAR = MaskEdBox1.Text
             BITTAR = MaskEdBox2.Text
 
-            SIRKETLIST1 = ""
+            sorgum = ""
             ' The numbering depends on this sort order. Row_ID breaks ties so that repeated runs
             ' number rows the same way.
-            SIRKETLIST1 = "select * from [" & TABLO & "].[MuhasebeIslemleri] where Tarih>='" & TARIHFORMATI(BASTAR) & "' and Tarih<='" & TARIHFORMATI(BITTAR) & "' " & ROW1 & " ORDER BY Tarih, Kod3,MaddeNo, Row_ID"
+            sorgum = "select * from [" & SirketKodu & "].[MuhasebeIslemleri] where Tarih>='" & TARIHFORMATI(BASTAR) & "' and Tarih<='" & TARIHFORMATI(BITTAR) & "' " & filtre & " ORDER BY Tarih, Kod3,MaddeNo, Row_ID"
             CONNECTION1 = New SqlConnection(CONNECTION)
             If CONNECTION1.State = ConnectionState.Closed Then CONNECTION1.Open()
             ' A second connection is opened because CONNECTION1 is busy with the open reader until
@@ -63,42 +63,42 @@ Public Class MUHMADDENODUZENLEME
             CONNECTION2 = New SqlConnection(CONNECTION)
             If CONNECTION2.State = ConnectionState.Closed Then CONNECTION2.Open()
 
-            CMD = New SqlCommand(SIRKETLIST1, CONNECTION1)
+            CMD = New SqlCommand(sorgum, CONNECTION1)
             ' The parameter is added only when the voucher-type clause is in the query.
-            If ROW1 <> "" Then CMD.Parameters.AddWithValue("@FisTipi", Trim(Combo2.Text))
+            If filtre <> "" Then CMD.Parameters.AddWithValue("@FisTipi", Trim(Combo2.Text))
             DR = CMD.ExecuteReader()
-            KEYDEGIS = Text5.Text
-            SUPERVISOR = ""
-            MAHSUP = 0
+            YeniMaddeno = Text5.Text
+            DegerfistipKontrol = ""
+            kayit = 0
             While DR.Read
                 ' The first row takes the starting number as is. Later rows move to the next
                 ' number only when the voucher type or the old item number changes, so rows that
                 ' shared an item number keep sharing one. Example: start 1, old numbers 5, 5, 8 of
                 ' the same type give 1, 1, 2.
-                If MAHSUP = 0 Then
-                    ANAPARABAKIYE = Trim(DR("MaddeNo").ToString)
-                    SUPERVISOR = Trim(DR("FisTipi").ToString)
-                    Dim CMD3 As New SqlCommand("UPDATE [" & TABLO & "].[MuhasebeIslemleri] set " & _
+                If kayit = 0 Then
+                    eskimadde = Trim(DR("MaddeNo").ToString)
+                    DegerfistipKontrol = Trim(DR("FisTipi").ToString)
+                    Dim CMD3 As New SqlCommand("UPDATE [" & SirketKodu & "].[MuhasebeIslemleri] set " & _
                           "MaddeNo=@MaddeNo " & _
                           "where Row_ID=@Row_ID ", CONNECTION2)
-                    CMD3.Parameters.AddWithValue("@MaddeNo", KEYDEGIS)
+                    CMD3.Parameters.AddWithValue("@MaddeNo", YeniMaddeno)
                     CMD3.Parameters.AddWithValue("@Row_ID", Trim(DR("Row_ID").ToString))
                     CMD3.ExecuteNonQuery()
                     CMD3.Parameters.Clear()
                     CMD3.Dispose()
                 Else
-                    If SUPERVISOR <> Trim(DR("FisTipi").ToString) Then
-                        KEYDEGIS += 1
-                    ElseIf ANAPARABAKIYE <> Trim(DR("MaddeNo").ToString) Then
-                        KEYDEGIS += 1
+                    If DegerfistipKontrol <> Trim(DR("FisTipi").ToString) Then
+                        YeniMaddeno += 1
+                    ElseIf eskimadde <> Trim(DR("MaddeNo").ToString) Then
+                        YeniMaddeno += 1
                     End If
-                    SUPERVISOR = Trim(DR("FisTipi").ToString)
-                    ANAPARABAKIYE = Trim(DR("MaddeNo").ToString)
+                    DegerfistipKontrol = Trim(DR("FisTipi").ToString)
+                    eskimadde = Trim(DR("MaddeNo").ToString)
 
-                    Dim CMD6 As New SqlCommand("UPDATE [" & TABLO & "].[MuhasebeIslemleri] set " & _
+                    Dim CMD6 As New SqlCommand("UPDATE [" & SirketKodu & "].[MuhasebeIslemleri] set " & _
                                                             "MaddeNo=@MaddeNo " & _
                                                             "where Row_ID=@Row_ID ", CONNECTION2)
-                    CMD6.Parameters.AddWithValue("@MaddeNo", KEYDEGIS)
+                    CMD6.Parameters.AddWithValue("@MaddeNo", YeniMaddeno)
                     CMD6.Parameters.AddWithValue("@Row_ID", Trim(DR("Row_ID").ToString))
                     CMD6.ExecuteNonQuery()
                     CMD6.Parameters.Clear()
@@ -106,7 +106,7 @@ Public Class MUHMADDENODUZENLEME
 
                 End If
 
-                MAHSUP += 1
+                kayit += 1
             End While
             CMD.Dispose()
             DR.Close()
@@ -115,10 +115,10 @@ Public Class MUHMADDENODUZENLEME
             CONNECTION2.Close()
             CONNECTION2.Dispose()
         Else
-            SIRKETTABLO = Replace(Strings.Left(Combo1.Text, 3), "]", "]]")
+            SirketKodu = Replace(Strings.Left(Combo1.Text, 3), "]", "]]")
             ' This updates every row of the company table. The dates, voucher type and starting
             ' number are not used here.
-            ClassFunction.TablodaInsertDeleteUpdate("Update [" & SIRKETTABLO & "].[MuhasebeIslemleri] set MaddeNo=FisNo")
+            ClassFunction.TablodaInsertDeleteUpdate("Update [" & SirketKodu & "].[MuhasebeIslemleri] set MaddeNo=FisNo")
         End If
         MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)
         Me.Close()

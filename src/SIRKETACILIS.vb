@@ -31,7 +31,7 @@ Public Class SIRKETACILIS
 
         ' Column 0 is SirketKod. The same value serves as schema, login, database user and
         ' Sirketler key below.
-        Dim sirketad As String = dataGridView1.Rows(dataGridView1.CurrentRow.Index).Cells(0).Value
+        Dim sirketkodu As String = dataGridView1.Rows(dataGridView1.CurrentRow.Index).Cells(0).Value
         Dim Soru As Integer
         Soru = MsgBox("Şirketi Silmek İstiyor Musunuz?", vbQuestion + vbYesNo, "ARAS")
         If Soru = vbYes Then
@@ -43,12 +43,12 @@ Public Class SIRKETACILIS
             If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
 
             Dim Soru2 As Integer
-            Soru2 = MsgBox(Trim(sirketad) & " Şirketine Ait Tüm Tablolar Silinecektir. Emin Misiniz?", vbQuestion + vbYesNo, "ARAS")
+            Soru2 = MsgBox(Trim(sirketkodu) & " Şirketine Ait Tüm Tablolar Silinecektir. Emin Misiniz?", vbQuestion + vbYesNo, "ARAS")
             If Soru2 = vbYes Then
 
                 ' Doubling ']' keeps the code inside the bracketed schema name, so "AB]C"
                 ' becomes [AB]]C].
-                Dim sema As String = Replace(Trim(sirketad), "]", "]]")
+                Dim sema As String = Replace(Trim(sirketkodu), "]", "]]")
 
                 ClassFunction.TablodaInsertDeleteUpdate("drop table [" & sema & "].[CariHesapIslemleri]")
                 ClassFunction.TablodaInsertDeleteUpdate("drop table [" & sema & "].[CariHesapKartlari]")
@@ -106,14 +106,14 @@ Public Class SIRKETACILIS
                 Err.Clear()
                 ' Single quotes are doubled because the code is embedded in a quoted string
                 ' literal.
-                ClassFunction.TablodaInsertDeleteUpdate("exec sp_revokedbaccess '" & Replace(Trim(sirketad), "'", "''") & "'")
+                ClassFunction.TablodaInsertDeleteUpdate("exec sp_revokedbaccess '" & Replace(Trim(sirketkodu), "'", "''") & "'")
                 If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
-                ClassFunction.TablodaInsertDeleteUpdate("exec sp_droplogin '" & Replace(Trim(sirketad), "'", "''") & "'")
+                ClassFunction.TablodaInsertDeleteUpdate("exec sp_droplogin '" & Replace(Trim(sirketkodu), "'", "''") & "'")
                 If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
 
                 ' The Sirketler row is removed last, after the tables and login, so the
                 ' company stays in the list when an earlier step fails.
-                ClassFunction.TablodaInsertDeleteUpdate("delete from dbo.Sirketler where SirketKod='" & Replace(Trim(sirketad), "'", "''") & "'")
+                ClassFunction.TablodaInsertDeleteUpdate("delete from dbo.Sirketler where SirketKod='" & Replace(Trim(sirketkodu), "'", "''") & "'")
                 If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ARAS") : Exit Sub
                 MsgBox("Şirket Bilgileri Başarı İle Silinmiştir..!", vbCritical, "ARAS")
                 Listele()

@@ -29,9 +29,9 @@ Public Class STIDEVIR
         Dim Sorgu1 As String
         Dim cmd, cmd1 As SqlCommand
         Dim conn3 As SqlConnection
-        Dim hgd, hgd1 As Object
+        Dim SirketKodu2, SirketKodu As Object
         Dim okuyucu As SqlDataReader
-        Dim NoDeger, Evrak As String
+        Dim GirisNo, CikisNo As String
         Dim SevkMiktar As Double
 
         If Combo3.Text = "" Then
@@ -53,8 +53,8 @@ Public Class STIDEVIR
         ' The first three characters of the combo text are the company code, used as the schema
         ' name; "]" is doubled so the code stays inside the bracket quoting. "001 - Name" gives
         ' 001.
-        hgd1 = Microsoft.VisualBasic.Left(Combo3.Text, 3).Replace("]", "]]")
-        hgd = Microsoft.VisualBasic.Left(Combo2.Text, 3).Replace("]", "]]")
+        SirketKodu = Microsoft.VisualBasic.Left(Combo3.Text, 3).Replace("]", "]]")
+        SirketKodu2 = Microsoft.VisualBasic.Left(Combo2.Text, 3).Replace("]", "]]")
 
         Sorgu1 = ""
 
@@ -66,9 +66,9 @@ Public Class STIDEVIR
             ' (Tutar-ToplamIskonto-MasrafTutar) over quantity. It counts only priced entries that
             ' are not warehouse transfers, and is 0 when there are none. Net 100 for 10 units plus
             ' 200 for 10 units gives 15.
-            Sorgu1 = "SELECT MalKodu,MalAdi,Birim, ((SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Giriş' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Çıkış' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)) as StokMiktari, " & " isnull((Select isnull(sum((Tutar-ToplamIskonto-MasrafTutar)),0)/Sum(Miktar) as Maliyet from [" & hgd1 & "].[StokIslemleri] where IslemTuru='Giriş' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo and KaynakEvrakTipi <> 'Depo Transfer Fişi' and Tutar>0),0) as KalanTutar " & " FROM [" & hgd1 & "].[StokKartlari] D" & " WHERE ((SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Giriş' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Çıkış' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)) <>0 " & " GROUP BY MalKodu,MalAdi,Birim" & " order by MalKodu"
+            Sorgu1 = "SELECT MalKodu,MalAdi,Birim, ((SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Giriş' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Çıkış' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)) as StokMiktari, " & " isnull((Select isnull(sum((Tutar-ToplamIskonto-MasrafTutar)),0)/Sum(Miktar) as Maliyet from [" & SirketKodu & "].[StokIslemleri] where IslemTuru='Giriş' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo and KaynakEvrakTipi <> 'Depo Transfer Fişi' and Tutar>0),0) as KalanTutar " & " FROM [" & SirketKodu & "].[StokKartlari] D" & " WHERE ((SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Giriş' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Çıkış' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu and Depo=@Depo)) <>0 " & " GROUP BY MalKodu,MalAdi,Birim" & " order by MalKodu"
         Else
-            Sorgu1 = "SELECT MalKodu,MalAdi,Birim, ((SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Giriş' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Çıkış' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu)) as StokMiktari, " & " isnull((Select isnull(sum((Tutar-ToplamIskonto-MasrafTutar)),0)/Sum(Miktar) as Maliyet from [" & hgd1 & "].[StokIslemleri] where IslemTuru='Giriş' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu and KaynakEvrakTipi <> 'Depo Transfer Fişi' and Tutar>0),0) as KalanTutar " & " FROM [" & hgd1 & "].[StokKartlari] D" & " WHERE ((SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Giriş' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & hgd1 & "].[StokIslemleri] WHERE [" & hgd1 & "].[StokIslemleri].IslemTuru='Çıkış' and [" & hgd1 & "].[StokIslemleri].MalKodu = D.MalKodu)) <>0 " & " GROUP BY MalKodu,MalAdi,Birim" & "  order by MalKodu"
+            Sorgu1 = "SELECT MalKodu,MalAdi,Birim, ((SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Giriş' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Çıkış' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu)) as StokMiktari, " & " isnull((Select isnull(sum((Tutar-ToplamIskonto-MasrafTutar)),0)/Sum(Miktar) as Maliyet from [" & SirketKodu & "].[StokIslemleri] where IslemTuru='Giriş' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu and KaynakEvrakTipi <> 'Depo Transfer Fişi' and Tutar>0),0) as KalanTutar " & " FROM [" & SirketKodu & "].[StokKartlari] D" & " WHERE ((SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Giriş' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu)" & "-(SELECT isnull(SUM(Miktar), 0) From [" & SirketKodu & "].[StokIslemleri] WHERE [" & SirketKodu & "].[StokIslemleri].IslemTuru='Çıkış' and [" & SirketKodu & "].[StokIslemleri].MalKodu = D.MalKodu)) <>0 " & " GROUP BY MalKodu,MalAdi,Birim" & "  order by MalKodu"
         End If
 
         ' A second connection is opened because the reader on conn2 stays open while the inserts
@@ -92,40 +92,40 @@ Public Class STIDEVIR
 
         ' Next number is the highest series D entry slip IDNo plus one, left-padded to six digits.
         ' Highest 41 gives 000042. Numbers already six digits or longer are left as they are.
-        NoDeger = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & hgd & "].[StokIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = 'Stok Giriş Fişi')")
-        NoDeger = NoDeger + 1
-        Select Case Len(Trim(NoDeger)) - 1
+        GirisNo = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & SirketKodu2 & "].[StokIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = 'Stok Giriş Fişi')")
+        GirisNo = GirisNo + 1
+        Select Case Len(Trim(GirisNo)) - 1
             Case 0
-                NoDeger = "00000" & NoDeger
+                GirisNo = "00000" & GirisNo
             Case 1
-                NoDeger = "0000" & NoDeger
+                GirisNo = "0000" & GirisNo
             Case 2
-                NoDeger = "000" & NoDeger
+                GirisNo = "000" & GirisNo
             Case 3
-                NoDeger = "00" & NoDeger
+                GirisNo = "00" & GirisNo
             Case 4
-                NoDeger = "0" & NoDeger
+                GirisNo = "0" & GirisNo
             Case 5
-                NoDeger = Trim(NoDeger)
+                GirisNo = Trim(GirisNo)
         End Select
 
         ' Exit slips are numbered from the highest series D exit slip, as entry slips are from the
         ' highest entry slip.
-        Evrak = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & hgd & "].[StokIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = 'Stok Çıkış Fişi')")
-        Evrak = Evrak + 1
-        Select Case Len(Trim(Evrak)) - 1
+        CikisNo = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(IDNo), 0) AS SonEvrakNo FROM [" & SirketKodu2 & "].[StokIslemleri] WHERE (Seri = 'D') AND (KaynakEvrakTipi = 'Stok Çıkış Fişi')")
+        CikisNo = CikisNo + 1
+        Select Case Len(Trim(CikisNo)) - 1
             Case 0
-                Evrak = "00000" & Evrak
+                CikisNo = "00000" & CikisNo
             Case 1
-                Evrak = "0000" & Evrak
+                CikisNo = "0000" & CikisNo
             Case 2
-                Evrak = "000" & Evrak
+                CikisNo = "000" & CikisNo
             Case 3
-                Evrak = "00" & Evrak
+                CikisNo = "00" & CikisNo
             Case 4
-                Evrak = "0" & Evrak
+                CikisNo = "0" & CikisNo
             Case 5
-                Evrak = Trim(Evrak)
+                CikisNo = Trim(CikisNo)
         End Select
 
         While okuyucu.Read
@@ -134,12 +134,12 @@ Public Class STIDEVIR
                 ' Quantity-weighted average of SevkMiktar over priced entries in the source
                 ' company's schema, rounded to a whole number. Entries (2 x 10) and (5 x 30) give 170/40 =
                 ' 4.25, stored as 4. Any failure leaves 0.
-                SevkMiktar = ClassFunction.Tablodanbak("Select isnull(sum(SevkMiktar*Miktar)/Sum(Miktar),0) as BirimValor from [" + hgd1 + "].StokIslemleri where (IslemTuru='Giriş') and (Tutar>0) and MalKodu='" + Trim(okuyucu("MalKodu").ToString).Replace("'", "''") + "'")
+                SevkMiktar = ClassFunction.Tablodanbak("Select isnull(sum(SevkMiktar*Miktar)/Sum(Miktar),0) as BirimValor from [" + SirketKodu + "].StokIslemleri where (IslemTuru='Giriş') and (Tutar>0) and MalKodu='" + Trim(okuyucu("MalKodu").ToString).Replace("'", "''") + "'")
                 SevkMiktar = FormatNumber(SevkMiktar, 0)
             Catch ex As Exception
 
             End Try
-            cmd1 = New SqlCommand("INSERT INTO [" & hgd & "].[StokIslemleri]([MalKodu], [MalAdi], [Barkod], [Aciklama], [Tarih], [SevkTarihi], [EvrakNo], [Seri], [IdNo], [IrsaliyeNo], [SiparisNo], [IslemTipi], [IslemTuru], [CHKKodu], [CHKAdi], [Birim], [Birim1], [BirimMiktar], [Miktar], [SevkMiktar], [BirimFiyat], [Fiyat], [BirimTutar], [Tutar], [DovizTL], [DovizCinsi], [DovizKuru], [DovizBirimFiyat], [DovizTutar], [Irsfat], [KaynakEvrakTipi], [KDVOran], [KDVTutar], [KDVDahilHaric], [OTVOran], [OTVTutar], [OranIskonto], [OranIskonto2], [OranIskonto3], [TutarIskonto], [ToplamIskonto], [MasrafTutar], [Depo], [SeriNo], [IDSiparis], [Kod1], [Kod2], [Kod3], [Kod4], [Kod5], [Kaydeden], [KayitTarihi], [Degistiren], [DegisiklikTarihi], [IDMalKodu]) " & " VALUES(@MalKodu, @MalAdi, @Barkod, @Aciklama, @Tarih, @SevkTarihi, @EvrakNo, @Seri, @IdNo, @IrsaliyeNo, @SiparisNo, @IslemTipi, @IslemTuru, @CHKKodu, @CHKAdi, @Birim, @Birim1, @BirimMiktar, @Miktar, @SevkMiktar, @BirimFiyat, @Fiyat, @BirimTutar, @Tutar, @DovizTL, @DovizCinsi, @DovizKuru, @DovizBirimFiyat, @DovizTutar, @Irsfat, @KaynakEvrakTipi, @KDVOran, @KDVTutar, @KDVDahilHaric, @OTVOran, @OTVTutar, @OranIskonto, @OranIskonto2, @OranIskonto3, @TutarIskonto, @ToplamIskonto, @MasrafTutar, @Depo, @SeriNo, @IDSiparis, @Kod1, @Kod2, @Kod3, @Kod4, @Kod5, @Kaydeden, @KayitTarihi, @Degistiren, @DegisiklikTarihi, @IDMalKodu)", conn3)
+            cmd1 = New SqlCommand("INSERT INTO [" & SirketKodu2 & "].[StokIslemleri]([MalKodu], [MalAdi], [Barkod], [Aciklama], [Tarih], [SevkTarihi], [EvrakNo], [Seri], [IdNo], [IrsaliyeNo], [SiparisNo], [IslemTipi], [IslemTuru], [CHKKodu], [CHKAdi], [Birim], [Birim1], [BirimMiktar], [Miktar], [SevkMiktar], [BirimFiyat], [Fiyat], [BirimTutar], [Tutar], [DovizTL], [DovizCinsi], [DovizKuru], [DovizBirimFiyat], [DovizTutar], [Irsfat], [KaynakEvrakTipi], [KDVOran], [KDVTutar], [KDVDahilHaric], [OTVOran], [OTVTutar], [OranIskonto], [OranIskonto2], [OranIskonto3], [TutarIskonto], [ToplamIskonto], [MasrafTutar], [Depo], [SeriNo], [IDSiparis], [Kod1], [Kod2], [Kod3], [Kod4], [Kod5], [Kaydeden], [KayitTarihi], [Degistiren], [DegisiklikTarihi], [IDMalKodu]) " & " VALUES(@MalKodu, @MalAdi, @Barkod, @Aciklama, @Tarih, @SevkTarihi, @EvrakNo, @Seri, @IdNo, @IrsaliyeNo, @SiparisNo, @IslemTipi, @IslemTuru, @CHKKodu, @CHKAdi, @Birim, @Birim1, @BirimMiktar, @Miktar, @SevkMiktar, @BirimFiyat, @Fiyat, @BirimTutar, @Tutar, @DovizTL, @DovizCinsi, @DovizKuru, @DovizBirimFiyat, @DovizTutar, @Irsfat, @KaynakEvrakTipi, @KDVOran, @KDVTutar, @KDVDahilHaric, @OTVOran, @OTVTutar, @OranIskonto, @OranIskonto2, @OranIskonto3, @TutarIskonto, @ToplamIskonto, @MasrafTutar, @Depo, @SeriNo, @IDSiparis, @Kod1, @Kod2, @Kod3, @Kod4, @Kod5, @Kaydeden, @KayitTarihi, @Degistiren, @DegisiklikTarihi, @IDMalKodu)", conn3)
 
             cmd1.Parameters.AddWithValue("@MalKodu", Trim(okuyucu("MalKodu").ToString))
             cmd1.Parameters.AddWithValue("@MalAdi", Trim(okuyucu("MalAdi").ToString))
@@ -148,12 +148,12 @@ Public Class STIDEVIR
             ' The picker text is parsed with the current culture.
             cmd1.Parameters.AddWithValue("@Tarih", CDate(MaskEdBox1.Text))
             cmd1.Parameters.AddWithValue("@SevkTarihi", CDate(MaskEdBox1.Text))
-            ' A positive balance becomes an entry slip under NoDeger, a negative one an exit slip
-            ' under Evrak. A zero balance never reaches here because the query filters it out.
+            ' A positive balance becomes an entry slip under GirisNo, a negative one an exit slip
+            ' under CikisNo. A zero balance never reaches here because the query filters it out.
             If CDbl(okuyucu("StokMiktari").ToString) > 0 Then
-                cmd1.Parameters.AddWithValue("@EvrakNo", "D" + NoDeger)
+                cmd1.Parameters.AddWithValue("@EvrakNo", "D" + GirisNo)
                 cmd1.Parameters.AddWithValue("@Seri", "D")
-                cmd1.Parameters.AddWithValue("@IdNo", NoDeger)
+                cmd1.Parameters.AddWithValue("@IdNo", GirisNo)
                 cmd1.Parameters.AddWithValue("@IslemTuru", "Giriş")
                 cmd1.Parameters.AddWithValue("@KaynakEvrakTipi", "Stok Giriş Fişi")
                 cmd1.Parameters.AddWithValue("@BirimFiyat", CDbl(okuyucu("KalanTutar").ToString))
@@ -163,9 +163,9 @@ Public Class STIDEVIR
                 cmd1.Parameters.AddWithValue("@BirimTutar", Math.Abs(CDbl(okuyucu("StokMiktari").ToString)) * CDbl(okuyucu("KalanTutar").ToString))
                 cmd1.Parameters.AddWithValue("@Tutar", Math.Abs(CDbl(okuyucu("StokMiktari").ToString)) * CDbl(okuyucu("KalanTutar").ToString))
             Else
-                cmd1.Parameters.AddWithValue("@EvrakNo", "D" + Evrak)
+                cmd1.Parameters.AddWithValue("@EvrakNo", "D" + CikisNo)
                 cmd1.Parameters.AddWithValue("@Seri", "D")
-                cmd1.Parameters.AddWithValue("@IdNo", Evrak)
+                cmd1.Parameters.AddWithValue("@IdNo", CikisNo)
                 cmd1.Parameters.AddWithValue("@IslemTuru", "Çıkış")
                 cmd1.Parameters.AddWithValue("@KaynakEvrakTipi", "Stok Çıkış Fişi")
                 cmd1.Parameters.AddWithValue("@BirimFiyat", CDbl(okuyucu("KalanTutar").ToString))
