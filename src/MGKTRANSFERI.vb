@@ -2,13 +2,13 @@ Imports System.Data.SqlClient
 
 Public Class MGKTRANSFERI
     Private Sub MGKTRANSFERI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim SQLConnection As New SqlClient.SqlConnection(CONNECTION)
-        If SQLConnection.State = ConnectionState.Closed Then SQLConnection.Open()
+        Dim Baglanti As New SqlClient.SqlConnection(CONNECTION)
+        If Baglanti.State = ConnectionState.Closed Then Baglanti.Open()
         Dim oReadercmb As SqlDataReader
         Dim CmbSC As String
         Dim SorguSC As SqlCommand
         CmbSC = "Select SirketKod,SirketAdi  from [dbo].[Sirketler]"
-        SorguSC = New SqlClient.SqlCommand(CmbSC, SQLConnection)
+        SorguSC = New SqlClient.SqlCommand(CmbSC, Baglanti)
         oReadercmb = SorguSC.ExecuteReader
         Do While oReadercmb.Read
             ' Both lists get the same "code - name" text, which the transfer and the sameness
@@ -16,8 +16,8 @@ Public Class MGKTRANSFERI
             Combo1.Items.Add(oReadercmb("SirketKod").ToString & " - " & oReadercmb("SirketAdi").ToString)
             Combo2.Items.Add(oReadercmb("SirketKod").ToString & " - " & oReadercmb("SirketAdi").ToString)
         Loop
-        SQLConnection.Close()
-        SQLConnection.Dispose()
+        Baglanti.Close()
+        Baglanti.Dispose()
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

@@ -12,10 +12,10 @@ Public Class MUHFISNODUZENLEME
   
         Dim CMD As SqlCommand
         CMD = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", BAGLANTI)
-        Dim Sorgu As SqlDataReader
-        Sorgu = CMD.ExecuteReader
-        While Sorgu.Read
-            Combo1.Items.Add(Sorgu.Item("SirketKod").ToString & " - " & Sorgu.Item("SirketAdi").ToString)
+        Dim Oku As SqlDataReader
+        Oku = CMD.ExecuteReader
+        While Oku.Read
+            Combo1.Items.Add(Oku.Item("SirketKod").ToString & " - " & Oku.Item("SirketAdi").ToString)
         End While
         BAGLANTI.Close()
         BAGLANTI.Dispose()
@@ -66,21 +66,21 @@ Public Class MUHFISNODUZENLEME
         CMD.Parameters.AddWithValue("@Tarih2", TARIHFORMATI(TARIH2))
         ' Added only when the query text holds the @FisTipi placeholder.
         If filtre <> "" Then CMD.Parameters.AddWithValue("@FisTipi", Combo2.Text)
-        Dim Sorgu As SqlDataReader = CMD.ExecuteReader
+        Dim Oku As SqlDataReader = CMD.ExecuteReader
 
         Dim YeniFisno As Double = CDbl(Text5.Text)
         Dim DegerfistipKontrol As String = ""
         Dim kayit As Double = 0
-        While Sorgu.Read
+        While Oku.Read
             ' The first row keeps the starting number and only seeds the values that later rows
             ' are compared against.
             If kayit = 0 Then
-                eskifis = CDbl(Trim(Sorgu.Item("FisNo").ToString))
-                DegerfistipKontrol = Trim(Sorgu.Item("FisTipi").ToString)
+                eskifis = CDbl(Trim(Oku.Item("FisNo").ToString))
+                DegerfistipKontrol = Trim(Oku.Item("FisTipi").ToString)
 
                 Dim SQL1 As New SqlCommand("UPDATE [" & company1 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", BAGLANTI1)
                 SQL1.Parameters.AddWithValue("@FisNo", YeniFisno)
-                SQL1.Parameters.AddWithValue("@Row_ID", Trim(Sorgu.Item("Row_ID").ToString))
+                SQL1.Parameters.AddWithValue("@Row_ID", Trim(Oku.Item("Row_ID").ToString))
                 SQL1.ExecuteNonQuery()
                 SQL1.Parameters.Clear()
                 SQL1.Dispose()
@@ -89,19 +89,19 @@ Public Class MUHFISNODUZENLEME
                 ' A new number starts when the voucher type or the old FisNo changes. Starting
                 ' from 100, rows (Tahsil 5), (Tahsil 5), (Tahsil 7), (Mahsup 7) get 100, 100, 101,
                 ' 102.
-                If (DegerfistipKontrol <> Trim(Sorgu.Item("FisTipi").ToString)) Then
+                If (DegerfistipKontrol <> Trim(Oku.Item("FisTipi").ToString)) Then
                     YeniFisno = YeniFisno + 1
                 Else
-                    If Not (eskifis = CDbl(Trim(Sorgu.Item("FisNo").ToString))) Then
+                    If Not (eskifis = CDbl(Trim(Oku.Item("FisNo").ToString))) Then
                         YeniFisno = YeniFisno + 1
                     End If
                 End If
 
-                DegerfistipKontrol = Trim(Sorgu.Item("FisTipi").ToString)
-                eskifis = CDbl(Trim(Sorgu.Item("FisNo").ToString))
+                DegerfistipKontrol = Trim(Oku.Item("FisTipi").ToString)
+                eskifis = CDbl(Trim(Oku.Item("FisNo").ToString))
                 Dim SQL1 As New SqlCommand("UPDATE [" & company1 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", BAGLANTI1)
                 SQL1.Parameters.AddWithValue("@FisNo", YeniFisno)
-                SQL1.Parameters.AddWithValue("@Row_ID", Trim(Sorgu.Item("Row_ID").ToString))
+                SQL1.Parameters.AddWithValue("@Row_ID", Trim(Oku.Item("Row_ID").ToString))
                 SQL1.ExecuteNonQuery()
                 SQL1.Parameters.Clear()
                 SQL1.Dispose()
@@ -113,7 +113,7 @@ Public Class MUHFISNODUZENLEME
 
         CMD.Dispose()
 
-        Sorgu.Close()
+        Oku.Close()
         BAGLANTI.Close()
         BAGLANTI.Dispose()
         BAGLANTI1.Close()
