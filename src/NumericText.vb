@@ -11,7 +11,7 @@ Public Class NumericText
         MyBase.OnKeyDown(e)
         If e.KeyCode = Keys.Enter Then
             e.Handled = True
-            SendKeys.Send("{TAB}")
+            Me.FindForm().SelectNextControl(Me, True, True, True, True)
         End If
 
     End Sub

@@ -10,10 +10,10 @@ Public Class OzelDateTimePicker
         Dim KeyAscii As Integer = Asc(e.KeyChar)
         Select Case KeyAscii
 
-            ' Enter is swallowed and sent as Tab to move to the next control.
+            ' Enter is swallowed and moves the focus to the next control in tab order.
             Case 13 'Enter
                 e.Handled = True
-                SendKeys.Send("{TAB}")
+                Me.FindForm().SelectNextControl(Me, True, True, True, True)
 
             ' Space sets the picker to today's date.
             Case 32

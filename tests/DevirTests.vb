@@ -131,6 +131,8 @@ Public Class DevirTests
                 Pick(f.Combo3, kaynak)
                 Pick(f.Combo2, hedef)
                 f.MaskEdBox1.Value = New Date(2025, 1, 1)
+                PressEnter(f.MaskEdBox1)
+                Assert.Same(f.Button1, f.ActiveControl)
                 f.Button1.PerformClick()
             End Sub)
         Assert.Equal(1, Count("[D08].MuhasebeIslemleri", "HesapKodu='100' and IslemTuru='Borç' and BorcTutar=300 and AlacakTutar=0 and FisNo=8 and MaddeNo=13 and FisTipi='Açılış' and Ay='1' and VadeTarihi='Jan  1 202'"))

@@ -104,6 +104,8 @@ Public Class KullaniciTests
                 AddHandler f.Text1.TextChanged, Sub() degisen.Add(f.Text1.Text)
                 f.Text1.Text = "3" : f.Text2.Text = "4" : f.Text3.Text = "2"
                 Assert.Equal({"3"}, degisen)
+                PressEnter(f.Text1)
+                Assert.Same(f.Text2, f.ActiveControl)
                 f.Button1.PerformClick()
             End Sub)
         Assert.Equal("4", Scalar("select Tanim from dbo.TANIMLAR where SirketKod='O01' and IslemTuru='Ondalık' and TanimTuru='Fiyat'"))

@@ -74,6 +74,8 @@ Public Class SirketTests
                 f.Button1.PerformClick()
                 Pick(f.Combo1, sirket)
                 f.Text1.Text = "gizli" : f.Text2.Text = "başka"
+                PressEnter(f.Text1)
+                Assert.Same(f.Text2, f.ActiveControl)
                 f.Button1.PerformClick()
                 f.Text2.Text = "gizli"
                 f.Button1.PerformClick()

@@ -50,7 +50,11 @@ Public Class TransferTests
     Public Sub KodlarEklenir()
         Company("T01")
         Exec("insert into [T01].KOD (IslemKodu,Tip,Kod,Aciklama) values ('CARI','Kod1','İST','İstanbul')")
-        Copy(Of KODTANIMTRANSFERI)("43 - Şirketlerarası Kod Transferi", Nothing)
+        Copy(Of KODTANIMTRANSFERI)("43 - Şirketlerarası Kod Transferi",
+            Sub(f)
+                PressEnter(f.Combo1)
+                Assert.Same(f.Combo2, f.ActiveControl)
+            End Sub)
         Assert.Equal(1, Count("[T02].KOD", "Kod='İST' and Aciklama='İstanbul'"))
     End Sub
 

@@ -141,6 +141,13 @@ Public Module Ui
         combo.SelectedIndex = combo.Items.IndexOf(text)
     End Sub
 
+    ''' <summary>Puts the focus in the box and raises Enter on it as a key press does: KeyDown, then KeyPress.</summary>
+    Public Sub PressEnter(ByVal box As Control)
+        box.Select()
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, New Object() {New KeyEventArgs(Keys.Enter)})
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, New Object() {New KeyPressEventArgs(ChrW(13))})
+    End Sub
+
     Public Function Scalar(ByVal sql As String) As Object
         Using cnn As New SqlClient.SqlConnection(Baglanti)
             cnn.Open()
